@@ -1,0 +1,1 @@
+CREATE TABLE Dummy (ID INT);
