@@ -1,17 +1,17 @@
 #!/bin/bash
 # Installs what is missing, builds, and serves the site on http://127.0.0.1:${PORT:-8080}/ (MariaDB,
-# fastcgi-mono-server4 for src/, nginx in front) until stopped with Ctrl+C.
+# fastcgi-mono-server4 on port PORT+1000 for src/, nginx in front) until stopped with Ctrl+C.
 set -e
 cd "$(dirname "$0")/.."
-ROOT="$PWD"; RUN="$ROOT/.run"; PORT="${PORT:-8080}"
+ROOT="$PWD"; RUN="$ROOT/.run"; PORT="${PORT:-8080}"; FCGI=$((PORT + 1000)); CONF="$RUN/nginx-$PORT.conf"
 bash scripts/install.sh
 dotnet build src/CronoWEB.vbproj -nologo -v q
 bash scripts/db.sh
 mkdir -p "$RUN/nginx" src/RptFiles
-cat > "$RUN/nginx.conf" <<CONF
+cat > "$CONF" <<CONF
 daemon off;
-pid $RUN/nginx.pid;
-error_log $RUN/nginx.err;
+pid $RUN/nginx-$PORT.pid;
+error_log $RUN/nginx-$PORT.err;
 events {}
 http {
   access_log off;
@@ -21,7 +21,7 @@ http {
     listen 127.0.0.1:$PORT;
     root $ROOT/src;
     location / {
-      fastcgi_pass 127.0.0.1:9000;
+      fastcgi_pass 127.0.0.1:$FCGI;
       include /etc/nginx/fastcgi_params;
       fastcgi_param PATH_INFO "";
       fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
@@ -31,7 +31,7 @@ http {
 CONF
 trap 'kill $(jobs -p) 2>/dev/null' EXIT
 trap 'exit 0' INT TERM
-PATH="$ROOT/stubs:$PATH" MONO_IOMAP=all fastcgi-mono-server4 /applications=/:"$ROOT/src" /socket=tcp:127.0.0.1:9000 > "$RUN/fastcgi.log" 2>&1 &
-nginx -c "$RUN/nginx.conf" &
+PATH="$ROOT/stubs:$PATH" MONO_IOMAP=all fastcgi-mono-server4 /applications=/:"$ROOT/src" /socket=tcp:127.0.0.1:$FCGI > "$RUN/fastcgi-$PORT.log" 2>&1 &
+nginx -c "$CONF" &
 echo "CronoWEB: http://127.0.0.1:$PORT/"
 wait
