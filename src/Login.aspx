@@ -8,6 +8,14 @@
     </telerik:RadCodeBlock>
     <telerik:RadAjaxManager ID="RadAjaxManager1" runat="server" />
     <telerik:RadAjaxLoadingPanel ID="RadAjaxLoadingPanel1" runat="server" />
+    <telerik:RadWindow ID="rwLogin" runat="server" VisibleOnPageLoad="true" Width="360" Height="220">
+        <ContentTemplate>
+            <asp:Image ID="img" runat="server" ImageUrl="~/Images/Logo.png" />
+            <telerik:RadTextBox ID="txtUserName" runat="server" />
+            <telerik:RadTextBox ID="txtUserPwd" runat="server" TextMode="Password" />
+            <telerik:RadButton ID="rbConferma" runat="server" OnClientClicked="ShowWait" />
+        </ContentTemplate>
+    </telerik:RadWindow>
     <telerik:RadWindow ID="rwDlgMsg" runat="server" Modal="true">
         <ContentTemplate>
             <asp:Image ID="imgDlgMsg" runat="server" />
@@ -21,14 +29,6 @@
             <asp:Panel ID="Panel1" runat="server">
                 <telerik:RadLabel ID="lblWaitMsg" runat="server" />
             </asp:Panel>
-        </ContentTemplate>
-    </telerik:RadWindow>
-    <telerik:RadWindow ID="rwLogin" runat="server" VisibleOnPageLoad="true" Width="360" Height="220">
-        <ContentTemplate>
-            <asp:Image ID="img" runat="server" ImageUrl="~/Images/Logo.png" />
-            <telerik:RadTextBox ID="txtUserName" runat="server" />
-            <telerik:RadTextBox ID="txtUserPwd" runat="server" TextMode="Password" />
-            <telerik:RadButton ID="rbConferma" runat="server" OnClientClicked="ShowWait" />
         </ContentTemplate>
     </telerik:RadWindow>
 </asp:Content>

@@ -84,10 +84,15 @@ Public Class SiteClient
         Return Send(WebUtility.HtmlDecode(action), String.Join("&", form.Select(Function(kv) Uri.EscapeDataString(kv.Key) & "=" & Uri.EscapeDataString(kv.Value))))
     End Function
 
+    ''' <summary>Posts back as a click on the control whose ID is Id, with the given values.</summary>
+    Public Function Click(ByVal Id As String, ParamArray Values() As String) As String
+        Return Post({"__EVENTTARGET", ControlName(Id), "__EVENTARGUMENT", ""}.Concat(Values).ToArray())
+    End Function
+
     Public Shared Function LoggedIn(ByVal User As String, ByVal Password As String) As SiteClient
         Dim c As New SiteClient
         c.Get("Login.aspx")
-        c.Post("txtUserName", User, "txtUserPwd", Password, "rbConferma", "x")
+        c.Click("rbConferma", "txtUserName", User, "txtUserPwd", Password)
         Return c
     End Function
 End Class
