@@ -1,0 +1,142 @@
+Imports System.Reflection
+Imports System.Text.RegularExpressions
+
+Namespace TPFidelity
+
+    ''' <summary>Loyalty members: lists read viewClienteFidelity, items are rows of ClienteFidelity.</summary>
+    Public Class ClientiFid
+        Inherits TPAnag.AnagBase
+
+        ' Codes of InfoComuni 21, 17, 20, 19 and 18.
+        Public Enum Titolo
+            NotSpecified = 0 : Sig = 1 : Sigra = 2 : Dott = 3
+        End Enum
+        Public Enum Sesso
+            NotSpecified = 0 : Maschio = 1 : Femmina = 2
+        End Enum
+        Public Enum StatoCivile
+            NotSpecified = 0 : CelibeNubile = 1 : Coniugato = 2 : Divorziato = 3 : Vedovo = 4
+        End Enum
+        Public Enum LivelloIstruzione
+            NotSpecified = 0 : Elementare = 1 : Media = 2 : Diploma = 3 : Laurea = 4
+        End Enum
+        Public Enum Professione
+            NotSpecified = 0 : Dipendente = 1 : Autonomo = 2 : Studente = 3 : Pensionato = 4 : Altro = 5
+        End Enum
+
+        Public Enum CheckItemResult
+            No_Error = 0
+            InvalidName
+            InvalidSurname
+            InvalidBirthDate
+            InvalidGender
+            InvalidMaritalStatus
+            InvalidInstructionLevel
+            InvalidEmailAddress
+            InvalidPhoneNumber
+            MissingContacts
+            Under18Client
+        End Enum
+
+        ''' <summary>A member; every field but ID is the ClienteFidelity column of the same name.</summary>
+        Public Structure ClienteFid
+            Public ID As Integer
+            Public CodTitolo As Titolo
+            Public Nome As String
+            Public Cognome As String
+            Public CodSesso As Sesso
+            Public CodStatoCivile As StatoCivile
+            Public CodLivelloIstruzione As LivelloIstruzione
+            Public CodProfessione As Professione
+            Public Telefono1 As String
+            Public Telefono2 As String
+            Public TelMobile As String
+            Public IndirizzoEMail As String
+            Public Indirizzo As String
+            Public Citta As String
+            Public Prov As String
+            Public CAP As String
+            Public DataNascita As Date
+            Public CittaNascita As String
+            Public Nota As String
+
+            Public Sub SetDefault()
+                ID = -1 : DataNascita = NoDate : CodTitolo = 0 : CodSesso = 0 : CodStatoCivile = 0 : CodLivelloIstruzione = 0 : CodProfessione = 0
+                Nome = "" : Cognome = "" : Telefono1 = "" : Telefono2 = "" : TelMobile = "" : IndirizzoEMail = ""
+                Indirizzo = "" : Citta = "" : Prov = "" : CAP = "" : CittaNascita = "" : Nota = ""
+            End Sub
+        End Structure
+
+        Private Shared ReadOnly Campi As FieldInfo() = GetType(ClienteFid).GetFields().Where(Function(f) f.Name <> "ID").ToArray()
+
+        Public Sub New(ByVal DBParams As TPSqlServer.MSSqlServer.DBParameters)
+            MyBase.New(DBParams, "viewClienteFidelity", "IDClienteFid")
+        End Sub
+
+        Public Function GetPageIDs(ByVal Page As Integer, ByVal Size As Integer, ByVal Filter As String, ByVal Sort As String) As Collection(Of Integer)
+            Return New Collection(Of Integer)(PageIDs(Page, Size, Filter, Sort))
+        End Function
+
+        ''' <summary>The member; defaults (ID -1) when there is none.</summary>
+        Public Function GetItem(ByVal ID As Integer) As ClienteFid
+            Dim c As ClienteFid = Nothing
+            c.SetDefault()
+            Dim o As Object = c
+            For Each r As DataRow In Db.GetDataTable("SELECT * FROM ClienteFidelity WHERE IDClienteFid = @p0", ID).Rows
+                c.ID = ID
+                o = c
+                For Each f As FieldInfo In Campi
+                    If Not IsDBNull(r(f.Name)) Then f.SetValue(o, If(f.FieldType.IsEnum, [Enum].ToObject(f.FieldType, r(f.Name)), Convert.ChangeType(r(f.Name), f.FieldType)))
+                Next
+            Next
+            Return CType(o, ClienteFid)
+        End Function
+
+        Private Shared Function Valori(ByVal Item As ClienteFid) As Object()
+            Return Campi.Select(Function(f) If(f.FieldType.IsEnum, Convert.ToInt32(f.GetValue(Item)), f.GetValue(Item))).ToArray()
+        End Function
+
+        ''' <summary>Inserts the member and sets its new ID into Item.</summary>
+        Public Sub AddItem(ByRef Item As ClienteFid)
+            Item.ID = Db.ExecuteInsert("INSERT INTO ClienteFidelity (" & String.Join(",", Campi.Select(Function(f) f.Name)) & ") VALUES (" &
+                                       String.Join(",", Campi.Select(Function(f, i) "@p" & i)) & ")", Valori(Item))
+        End Sub
+
+        Public Sub UpdItem(ByVal Item As ClienteFid)
+            Db.ExecuteNonQuery("UPDATE ClienteFidelity SET " & String.Join(",", Campi.Select(Function(f, i) f.Name & " = @p" & i)) &
+                               " WHERE IDClienteFid = @p" & Campi.Length, Valori(Item).Concat({Item.ID}).ToArray())
+        End Sub
+
+        ''' <summary>Deletes the member and its consents (the caller dissociates its cards first).</summary>
+        Public Sub DelItem(ByVal Item As ClienteFid)
+            Db.ExecuteNonQuery("DELETE FROM ClienteFidConsenso WHERE IDClienteFid = @p0", Item.ID)
+            Db.ExecuteNonQuery("DELETE FROM ClienteFidelity WHERE IDClienteFid = @p0", Item.ID)
+        End Sub
+
+        ''' <summary>
+        ''' The reading of issue 2: name or surname empty -> InvalidName / InvalidSurname; birth date in the future, or
+        ''' none (1/1/1900) while b3 is on -> InvalidBirthDate; b2 on: sex, marital status and education must be
+        ''' specified (InvalidGender, InvalidMaritalStatus, InvalidInstructionLevel); an e-mail given that is not
+        ''' name@domain.tld -> InvalidEmailAddress; a phone given that is not a phone number (optional +, then 6 to 20
+        ''' digits, spaces, . / -, starting and ending with a digit) -> InvalidPhoneNumber; b4 on: at least one phone or
+        ''' the e-mail (MissingContacts); b5 on: a member whose birth date is given must be 18 or older (Under18Client).
+        ''' b2..b5 are the FidelityCliente settings 2..5.
+        ''' </summary>
+        Public Function CheckItem(ByVal Item As ClienteFid, ByVal b2 As Boolean, ByVal b3 As Boolean, ByVal b4 As Boolean, ByVal b5 As Boolean) As CheckItemResult
+            If String.IsNullOrWhiteSpace(Item.Nome) Then Return CheckItemResult.InvalidName
+            If String.IsNullOrWhiteSpace(Item.Cognome) Then Return CheckItemResult.InvalidSurname
+            Dim conData As Boolean = Item.DataNascita > NoDate
+            If Item.DataNascita > Date.Today OrElse (b3 AndAlso Not conData) Then Return CheckItemResult.InvalidBirthDate
+            If b2 AndAlso Item.CodSesso = Sesso.NotSpecified Then Return CheckItemResult.InvalidGender
+            If b2 AndAlso Item.CodStatoCivile = StatoCivile.NotSpecified Then Return CheckItemResult.InvalidMaritalStatus
+            If b2 AndAlso Item.CodLivelloIstruzione = LivelloIstruzione.NotSpecified Then Return CheckItemResult.InvalidInstructionLevel
+            If Not String.IsNullOrWhiteSpace(Item.IndirizzoEMail) AndAlso Not Regex.IsMatch(Item.IndirizzoEMail.Trim(), "^[^@\s]+@[^@\s]+\.[^@\s.]+$") Then Return CheckItemResult.InvalidEmailAddress
+            Dim tel As String() = {Item.Telefono1, Item.Telefono2, Item.TelMobile}
+            If tel.Any(Function(t) Not String.IsNullOrWhiteSpace(t) AndAlso Not Regex.IsMatch(t.Trim(), "^\+?[0-9][0-9 ./-]{4,18}[0-9]$")) Then Return CheckItemResult.InvalidPhoneNumber
+            If b4 AndAlso tel.Concat({Item.IndirizzoEMail}).All(Function(t) String.IsNullOrWhiteSpace(t)) Then Return CheckItemResult.MissingContacts
+            If b5 AndAlso conData AndAlso Item.DataNascita.AddYears(18) > Date.Today Then Return CheckItemResult.Under18Client
+            Return CheckItemResult.No_Error
+        End Function
+    End Class
+
+End Namespace
