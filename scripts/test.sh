@@ -10,7 +10,8 @@ for i in $(seq 600); do
   kill -0 $START 2>/dev/null || { cat .run/start-$PORT.log; exit 1; }
   sleep 1
 done
-PORT=$PORT dotnet test tests/CronoWEB.Tests/CronoWEB.Tests.vbproj -nologo
-RC=$?
+PORT=$PORT dotnet test tests/CronoWEB.Tests/CronoWEB.Tests.vbproj -nologo | tee .run/test.log
+RC=${PIPESTATUS[0]}
+sed -nE 's/.*Failed: +([0-9]+), Passed: +([0-9]+), Skipped: +([0-9]+).*/\2 passed, \1 failed, \3 skipped/p' .run/test.log | tail -1
 kill $START; wait $START 2>/dev/null
 exit $RC
