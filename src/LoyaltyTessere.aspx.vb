@@ -517,7 +517,7 @@ Public Class LoyaltyTessere
             Dim aFields As String() = {"Codice", "Cognome", "Nome", "DataNascita", "FullDescrPV", "DataUltimaSpesa", "DescrStatoTessFid", "DescrCatTessFid", "DescrCircuitoTessFid", "CodTessFidMadre"}
             Dim aLabels As String() = {_PageMethods.GetLocString(10000004, aLingua, Session), _PageMethods.GetLocString(10000005, aLingua, Session), _PageMethods.GetLocString(10000006, aLingua, Session), _PageMethods.GetLocString(10000007, aLingua, Session), _PageMethods.GetLocString(10000008, aLingua, Session), _PageMethods.GetLocString(10000009, aLingua, Session), _PageMethods.GetLocString(10000010, aLingua, Session), _PageMethods.GetLocString(10000011, aLingua, Session), _PageMethods.GetLocString(10000012, aLingua, Session), _PageMethods.GetLocString(10000013, aLingua, Session)}
             Dim aWidths As Int16() = {15, 20, 20, 20, 30, 20, 20, 20, 20, 15}
-            Dim aFormats As String() = {String.Empty, String.Empty, "dd/MM/yyyy", String.Empty, String.Empty, "dd/MM/yyyy HH:mm", String.Empty, String.Empty, String.Empty, String.Empty}
+            Dim aFormats As String() = {String.Empty, String.Empty, String.Empty, "dd/MM/yyyy", String.Empty, "dd/MM/yyyy HH:mm", String.Empty, String.Empty, String.Empty, String.Empty}
 
             'determino filtro solo su punti vendita dell'utente e filtro aggiuntivo.
             Dim oFilter As String = Nothing
@@ -637,6 +637,7 @@ Public Class LoyaltyTessere
 
             'riempio le drop down ddl dialogo assegnazione punti manuali.
             FillDDLRaccolte()
+            ApplicaFiltro()
         End If
     End Sub
 
