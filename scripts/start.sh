@@ -7,7 +7,7 @@ ROOT="$PWD"; RUN="$ROOT/.run"; PORT="${PORT:-8080}"; FCGI=$((PORT + 1000)); CONF
 bash scripts/install.sh
 dotnet build src/CronoWEB.vbproj -nologo -v q
 bash scripts/db.sh
-mkdir -p "$RUN/nginx" src/RptFiles
+mkdir -p "$RUN/nginx" "$RUN/tmp-$PORT" src/RptFiles
 cat > "$CONF" <<CONF
 daemon off;
 pid $RUN/nginx-$PORT.pid;
@@ -31,7 +31,7 @@ http {
 CONF
 trap 'kill $(jobs -p) 2>/dev/null' EXIT
 trap 'exit 0' INT TERM
-PATH="$ROOT/stubs:$PATH" MONO_IOMAP=all fastcgi-mono-server4 /applications=/:"$ROOT/src" /socket=tcp:127.0.0.1:$FCGI > "$RUN/fastcgi-$PORT.log" 2>&1 &
+PATH="$ROOT/stubs:$PATH" MONO_IOMAP=all TMPDIR="$RUN/tmp-$PORT" fastcgi-mono-server4 /applications=/:"$ROOT/src" /socket=tcp:127.0.0.1:$FCGI > "$RUN/fastcgi-$PORT.log" 2>&1 &
 nginx -c "$CONF" &
 echo "CronoWEB: http://127.0.0.1:$PORT/"
 wait

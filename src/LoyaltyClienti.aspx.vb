@@ -233,6 +233,9 @@ Public Class LoyaltyClienti
         End Using
 
     End Sub
+    Private Sub rgClienti_PageIndexChanged(sender As Object, e As GridPageChangedEventArgs) Handles rgClienti.PageIndexChanged
+        ViewState("GridPageNum") = e.NewPageIndex + 1
+    End Sub
     Private Sub rgClienti_DetailTableDataBind(sender As Object, e As GridDetailTableDataBindEventArgs) Handles rgClienti.DetailTableDataBind
 
         Dim dataItem As GridDataItem = e.DetailTableView.ParentItem
@@ -497,6 +500,7 @@ Public Class LoyaltyClienti
         FillDDLFilterPuntiVendita()
         FillDDLFilterCategorieTessFid()
         FillDDLFilterCircuitiTessFid()
+        ApplicaFiltro()
 
     End Sub
 #End Region

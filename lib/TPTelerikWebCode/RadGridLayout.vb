@@ -49,8 +49,8 @@ Namespace TPTelerikWebCode
                                      ByVal AllowEdit As Boolean,
                                      ByVal AddRowSel As Boolean)
 
-            ' La selezione multipla è della griglia: la impostano solo le chiamate sulla tabella master.
-            If TableView Is TableView.OwnerGrid.MasterTableView Then TableView.OwnerGrid.AllowMultiRowSelection = AllowMultiRowSelection OrElse AddRowSel
+            ' La selezione multipla è della griglia: la accendono solo le chiamate sulla tabella master (False lascia quella del markup).
+            If TableView Is TableView.OwnerGrid.MasterTableView AndAlso (AllowMultiRowSelection OrElse AddRowSel) Then TableView.OwnerGrid.AllowMultiRowSelection = True
 
             TableView.AllowPaging = AllowPaging
             TableView.AllowCustomPaging = AllowCustomPaging

@@ -33,7 +33,7 @@ Public Class SiteClient
         End Using
         Html = Encoding.UTF8.GetString(Body)
         Fields.Clear()
-        For Each m As Match In Regex.Matches(Html, "<(input|select|textarea)\b[^>]*>(?:(?<=<select[^>]*>)(.*?)</select>|(?<=<textarea[^>]*>)(.*?)</textarea>)?", RegexOptions.Singleline Or RegexOptions.IgnoreCase)
+        For Each m As Match In Regex.Matches(Html, "<(input|select|textarea)\b(?:[^>""']|""[^""]*""|'[^']*')*>(?:(?<=<select[^>]*>)(.*?)</select>|(?<=<textarea[^>]*>)(.*?)</textarea>)?", RegexOptions.Singleline Or RegexOptions.IgnoreCase)
             Dim tag = m.Value, name = Attr(tag, "name")
             If name Is Nothing Then Continue For
             Select Case m.Groups(1).Value.ToLower() & ":" & If(Attr(tag, "type"), "").ToLower()
@@ -72,7 +72,7 @@ Public Class SiteClient
 
     ''' <summary>
     ''' Posts the page's form back with the given values, by control ID ("txtUserName") or by full
-    ''' name ("__EVENTTARGET"); Nothing removes a field (an unchecked box).
+    ''' name ("__EVENTTARGET"); Nothing removes a field (an unchecked box); values joined by NullChar post that name once each.
     ''' </summary>
     Public Function Post(ParamArray Values() As String) As String
         Dim form As New Dictionary(Of String, String)(Fields)
@@ -81,7 +81,7 @@ Public Class SiteClient
             If Values(i + 1) Is Nothing Then form.Remove(name) Else form(name) = Values(i + 1)
         Next
         Dim action = Regex.Match(Html, "<form[^>]*\saction=""([^""]*)""", RegexOptions.IgnoreCase).Groups(1).Value
-        Return Send(WebUtility.HtmlDecode(action), String.Join("&", form.Select(Function(kv) Uri.EscapeDataString(kv.Key) & "=" & Uri.EscapeDataString(kv.Value))))
+        Return Send(WebUtility.HtmlDecode(action), String.Join("&", form.SelectMany(Function(kv) kv.Value.Split(ControlChars.NullChar).Select(Function(v) Uri.EscapeDataString(kv.Key) & "=" & Uri.EscapeDataString(v)))))
     End Function
 
     ''' <summary>Posts back as a click on the control whose ID is Id, with the given values.</summary>

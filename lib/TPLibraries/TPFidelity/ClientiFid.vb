@@ -81,7 +81,7 @@ Namespace TPFidelity
         Public Function GetItem(ByVal ID As Integer) As ClienteFid
             Dim c As ClienteFid = Nothing
             c.SetDefault()
-            Dim o As Object = c
+            Dim o As ValueType = c ' not Object: VB would copy the boxed structure on each SetValue call
             For Each r As DataRow In Db.GetDataTable("SELECT * FROM ClienteFidelity WHERE IDClienteFid = @p0", ID).Rows
                 c.ID = ID
                 o = c
