@@ -145,7 +145,7 @@ Public Class Reports
     Private Sub ShowReport(ByVal ReportFullFileName As String, ByVal ReportParams As ReportParam(), Optional ByVal NumCopie As Int16 = 1)
         ' The timestamp has 17 digits, so Long.Parse cannot overflow: Long holds up to 19 digits.
         ' The PDF name changes with the clock, down to the fifth fractional digit of the second.
-        Dim RelPDFFileName As String = String.Format("~\RptFiles\RPT{0}.pdf", Base36Encode(Long.Parse(Now.ToString("yyMMddHHmmssfffff"))))
+        Dim RelPDFFileName As String = String.Format("~/RptFiles/RPT{0}.pdf", Base36Encode(Long.Parse(Now.ToString("yyMMddHHmmssfffff"))))
         Dim PDFFileName As String = Server.MapPath(RelPDFFileName)
 
         Dim Report As New Report
@@ -183,7 +183,7 @@ Public Class Reports
                 ' SelectedItems(0) throws.
                 Dim IDRaccoltaFid As Integer = Integer.Parse(rgWizardRaccolteFid.SelectedItems(0)("IDRaccoltaFid").Text)
 
-                Dim ReportFullFileName As String = IO.Path.Combine(IO.Path.Combine("~\Reports", "Fidelity"), "EstrattoContoTesseraRaccolta.frx")
+                Dim ReportFullFileName As String = IO.Path.Combine(IO.Path.Combine("~/Reports", "Fidelity"), "EstrattoContoTesseraRaccolta.frx")
                 Dim ReportParams As New List(Of ReportParam)
 
                 ReportParams.Add(New ReportParam("CodTessera", CardCode))
@@ -202,7 +202,7 @@ Public Class Reports
                 Dim ValSpesaMin As Decimal = rntbWizardValueIntervalInizio.Value
                 Dim ValSpesaMax As Decimal = rntbWizardValueIntervalFine.Value
 
-                Dim ReportFullFileName As String = IO.Path.Combine(IO.Path.Combine("~\Reports", "Fidelity"), "TessereAttivePeriodo.frx")
+                Dim ReportFullFileName As String = IO.Path.Combine(IO.Path.Combine("~/Reports", "Fidelity"), "TessereAttivePeriodo.frx")
                 Dim ReportParams As New List(Of ReportParam)
 
                 ' IDs are joined with commas in grid order. With no store checked, this passes an
@@ -224,7 +224,7 @@ Public Class Reports
                 Dim DataInizio2 As DateTime = rdpWizardDoubleDateIntervalInizio2.SelectedDate.Value
                 Dim DataFine2 As DateTime = rdpWizardDoubleDateIntervalFine2.SelectedDate.Value
 
-                Dim ReportFullFileName As String = IO.Path.Combine(IO.Path.Combine("~\Reports", "Fidelity"), "ClientiCrescitaFlessione.frx")
+                Dim ReportFullFileName As String = IO.Path.Combine(IO.Path.Combine("~/Reports", "Fidelity"), "ClientiCrescitaFlessione.frx")
                 Dim ReportParams As New List(Of ReportParam)
 
                 ReportParams.Add(New ReportParam("IDPuntiVendita", String.Join(",", IDsPV)))
