@@ -33,10 +33,15 @@ Namespace TPAnag
         End Function
 
         ''' <summary>The IDs of one 1-based page of Size rows, in Sort order (ID order when none).</summary>
-        Protected Function PageIDs(ByVal Page As Integer, ByVal Size As Integer, ByVal Filter As String, ByVal Sort As String) As List(Of Integer)
+        Protected Function PageIDs(ByVal Page As Integer, ByVal Size As Integer, ByVal Filter As String, ByVal Sort As String) As Collection(Of Integer)
             Dim sql As String = "SELECT " & IDField & " FROM " & TableName & Where(Filter) &
                 " ORDER BY " & If(String.IsNullOrWhiteSpace(Sort), IDField, Sort) & " LIMIT @p0 OFFSET @p1"
-            Return Db.GetDataTable(sql, Size, (Math.Max(Page, 1) - 1) * Size).AsEnumerable().Select(Function(r) CInt(r(0))).ToList()
+            Return IDs(Db.GetDataTable(sql, Size, (Math.Max(Page, 1) - 1) * Size))
+        End Function
+
+        ''' <summary>The first column of the rows, as IDs.</summary>
+        Protected Shared Function IDs(ByVal dt As DataTable) As Collection(Of Integer)
+            Return New Collection(Of Integer)(dt.AsEnumerable().Select(Function(r) CInt(r(0))).ToList())
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose

@@ -3,10 +3,6 @@ Namespace TPFidelity
     Friend Module Comune
         ''' <summary>The date that stands for "no date".</summary>
         Friend ReadOnly NoDate As New Date(1900, 1, 1)
-
-        Friend Function IDs(ByVal dt As DataTable) As Collection(Of Integer)
-            Return New Collection(Of Integer)(dt.AsEnumerable().Select(Function(r) CInt(r(0))).ToList())
-        End Function
     End Module
 
     Public Class CategorieTessFid

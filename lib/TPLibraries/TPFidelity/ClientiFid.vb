@@ -74,7 +74,7 @@ Namespace TPFidelity
         End Sub
 
         Public Function GetPageIDs(ByVal Page As Integer, ByVal Size As Integer, ByVal Filter As String, ByVal Sort As String) As Collection(Of Integer)
-            Return New Collection(Of Integer)(PageIDs(Page, Size, Filter, Sort))
+            Return PageIDs(Page, Size, Filter, Sort)
         End Function
 
         ''' <summary>The member; defaults (ID -1) when there is none.</summary>
