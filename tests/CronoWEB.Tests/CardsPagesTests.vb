@@ -29,7 +29,7 @@ Public Class CardsPagesTests
     End Function
 
     Private Shared Function Tx(ByVal Code As Integer, ParamArray Args() As Object) As String
-        Return String.Format(New TPBase.LocStrings(DBParams, TPBase.Enumerati.CodLingua.Italiano).GetText(Code, "<br />"), Args)
+        Return String.Format(LocText(Code, TPBase.Enumerati.CodLingua.Italiano), Args)
     End Function
 
     Private Shared Function Open(Optional ByVal User As String = "admin", Optional ByVal Pwd As String = "admin") As SiteClient

@@ -1,8 +1,4 @@
 Public Class LoginTests
-    Private Shared Function LocText(ByVal Code As Integer, ByVal Lingua As TPBase.Enumerati.CodLingua) As String
-        Return New TPBase.LocStrings(DBParams, Lingua).GetText(Code, "<br />")
-    End Function
-
     <Fact>
     Public Sub UserLogsInToTheHomePageInTheirLanguage()
         Dim c = SiteClient.LoggedIn("shopuser", "shop")

@@ -19,10 +19,6 @@ Public Class MembersPagesTests
         _Db.Dispose()
     End Sub
 
-    Private Shared Function Loc(ByVal Code As Integer, ByVal Lingua As CodLingua) As String
-        Return New TPBase.LocStrings(DBParams, Lingua).GetText(Code, "<br />")
-    End Function
-
     Private Function Member(ByVal Nome As String, Optional ByVal Tel As String = Nothing, Optional ByVal EMail As String = Nothing) As Integer
         Return _Db.ExecuteInsert("INSERT INTO ClienteFidelity (IDPV, Nome, Cognome, TelMobile, IndirizzoEMail) VALUES (1, @p0, @p1, @p2, @p3)", Nome, _Tag, Tel, EMail)
     End Function
@@ -147,10 +143,10 @@ Public Class MembersPagesTests
         Assert.Contains("&IDUtente=2&Language=2", List("shopuser", "shop").Html)
         Dim c = Form("shopuser", "shop", -1)
         c.Click("rbSave", "txtNome", "", "txtCognome", _Tag)
-        Assert.Contains(Loc(20000023, CodLingua.Inglese), c.Html)
+        Assert.Contains(LocText(20000023, CodLingua.Inglese), c.Html)
         Assert.Equal(0L, CLng(_Db.ExecuteScalar("SELECT COUNT(*) FROM ClienteFidelity WHERE Cognome = @p0", _Tag)))
         c.Click("rbSave", "txtNome", "Nuovo", "txtCognome", _Tag, "txtEMail", "nuovo@example.com")
-        Assert.Contains(Loc(20000004, CodLingua.Inglese), c.Html)
+        Assert.Contains(LocText(20000004, CodLingua.Inglese), c.Html)
         Dim t = _Db.GetDataTable("SELECT IDClienteFid, Nome, IndirizzoEMail FROM ClienteFidelity WHERE Cognome = @p0", _Tag)
         Assert.Equal(1, t.Rows.Count)
         Assert.Equal({"Nuovo", "nuovo@example.com"}, {t.Rows(0)(1).ToString, t.Rows(0)(2).ToString})
@@ -163,7 +159,7 @@ Public Class MembersPagesTests
         Dim c = Form("admin", "admin", a)
         Assert.Equal({"Na", _Tag, "333 1234567"}, {c.Fields("txtNome"), c.Fields("txtCognome"), c.Fields("txtNumTelMobile")})
         c.Click("rbSave", "txtCitta", "Bergamo", "ddlSesso", "2", "rdpDataNascita", "1980-05-17")
-        Assert.Contains(Loc(20000004, CodLingua.Italiano), c.Html)
+        Assert.Contains(LocText(20000004, CodLingua.Italiano), c.Html)
         c = Form("admin", "admin", a)
         Assert.Equal({"Na", "Bergamo", "2", "1980-05-17"}, {c.Fields("txtNome"), c.Fields("txtCitta"), c.Fields("ddlSesso"), c.Fields("rdpDataNascita")})
     End Sub
@@ -174,7 +170,7 @@ Public Class MembersPagesTests
         Dim own = Card(m), other = Card(o), free = Card(-1)
         Dim c = Form("admin", "admin", m)
         Dim Associa = Function(code As String) c.Click("rbCardCodeConfirm", "txtCardCode", code)
-        Dim msg = Function(code As Integer) Loc(code, CodLingua.Italiano)
+        Dim msg = Function(code As Integer) LocText(code, CodLingua.Italiano)
         Assert.Contains(msg(20000015), Associa(""))
         Assert.Contains(msg(20000027), Associa(_Tag & "X"))
         Assert.Contains(String.Format(msg(20000028), own), Associa(own))

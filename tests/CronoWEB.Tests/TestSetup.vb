@@ -13,4 +13,9 @@ Friend Module TestSetup
             Return p
         End Get
     End Property
+
+    ''' <summary>The UI text of Code in that language, with the line breaks the pages give it.</summary>
+    Friend Function LocText(ByVal Code As Integer, ByVal Lingua As TPBase.Enumerati.CodLingua) As String
+        Return New TPBase.LocStrings(DBParams, Lingua).GetText(Code, "<br />")
+    End Function
 End Module
