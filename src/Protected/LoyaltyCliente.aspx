@@ -37,7 +37,7 @@
         </telerik:RadCodeBlock>
         <telerik:RadAjaxManager ID="RadAjaxManager1" runat="server" />
         <telerik:RadAjaxLoadingPanel ID="RadAjaxLoadingPanel1" runat="server" />
-        <telerik:RadWindow ID="rwDlgMsg" runat="server" Modal="true">
+        <telerik:RadWindow ID="rwDlgMsg" runat="server" Modal="true" EnableViewState="false">
             <ContentTemplate>
                 <asp:Image ID="imgDlgMsg" runat="server" />
                 <telerik:RadLabel ID="lblDlgMsg" runat="server" /><br />

@@ -188,8 +188,12 @@ Public Class MembersPagesTests
         Dim c = Form("admin", "admin", m)
         Assert.Equal(ids, Keys(c, "rgCards"))
         Assert.Contains("type=""checkbox"" name=""rgCards$sel""", c.Html)
+        Dim refused = String.Format(LocText(20000028, CodLingua.Italiano), codes(0))
+        Assert.Contains(refused, c.Click("rbCardCodeConfirm", "txtCardCode", codes(0)))
         c.Click("rbDlgQuestionYes", "rgCards$sel", ids(0) & ControlChars.NullChar & ids(1))
         Assert.Equal({ids(2)}.ToList, Keys(c, "rgCards"))
+        Assert.DoesNotContain(refused, c.Html)
+        Assert.DoesNotMatch("id=""rwDlgMsg""[^>]*display:block", c.Html)
         Assert.Equal({-1, -1, m}, codes.Select(AddressOf Owner))
     End Sub
 
