@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Text.RegularExpressions
 
 Namespace TPFidelity
@@ -9,19 +8,37 @@ Namespace TPFidelity
 
         ' Codes of InfoComuni 21, 17, 20, 19 and 18.
         Public Enum Titolo
-            NotSpecified = 0 : Sig = 1 : Sigra = 2 : Dott = 3
+            NotSpecified = 0
+            Sig = 1
+            Sigra = 2
+            Dott = 3
         End Enum
         Public Enum Sesso
-            NotSpecified = 0 : Maschio = 1 : Femmina = 2
+            NotSpecified = 0
+            Maschio = 1
+            Femmina = 2
         End Enum
         Public Enum StatoCivile
-            NotSpecified = 0 : CelibeNubile = 1 : Coniugato = 2 : Divorziato = 3 : Vedovo = 4
+            NotSpecified = 0
+            CelibeNubile = 1
+            Coniugato = 2
+            Divorziato = 3
+            Vedovo = 4
         End Enum
         Public Enum LivelloIstruzione
-            NotSpecified = 0 : Elementare = 1 : Media = 2 : Diploma = 3 : Laurea = 4
+            NotSpecified = 0
+            Elementare = 1
+            Media = 2
+            Diploma = 3
+            Laurea = 4
         End Enum
         Public Enum Professione
-            NotSpecified = 0 : Dipendente = 1 : Autonomo = 2 : Studente = 3 : Pensionato = 4 : Altro = 5
+            NotSpecified = 0
+            Dipendente = 1
+            Autonomo = 2
+            Studente = 3
+            Pensionato = 4
+            Altro = 5
         End Enum
 
         Public Enum CheckItemResult
@@ -61,13 +78,27 @@ Namespace TPFidelity
             Public Nota As String
 
             Public Sub SetDefault()
-                ID = -1 : DataNascita = NoDate : CodTitolo = 0 : CodSesso = 0 : CodStatoCivile = 0 : CodLivelloIstruzione = 0 : CodProfessione = 0
-                Nome = "" : Cognome = "" : Telefono1 = "" : Telefono2 = "" : TelMobile = "" : IndirizzoEMail = ""
-                Indirizzo = "" : Citta = "" : Prov = "" : CAP = "" : CittaNascita = "" : Nota = ""
+                ID = -1
+                DataNascita = NoDate
+                CodTitolo = Titolo.NotSpecified
+                CodSesso = Sesso.NotSpecified
+                CodStatoCivile = StatoCivile.NotSpecified
+                CodLivelloIstruzione = LivelloIstruzione.NotSpecified
+                CodProfessione = Professione.NotSpecified
+                Nome = ""
+                Cognome = ""
+                Telefono1 = ""
+                Telefono2 = ""
+                TelMobile = ""
+                IndirizzoEMail = ""
+                Indirizzo = ""
+                Citta = ""
+                Prov = ""
+                CAP = ""
+                CittaNascita = ""
+                Nota = ""
             End Sub
         End Structure
-
-        Private Shared ReadOnly Campi As FieldInfo() = GetType(ClienteFid).GetFields().Where(Function(f) f.Name <> "ID").ToArray()
 
         Public Sub New(ByVal DBParams As TPSqlServer.MSSqlServer.DBParameters)
             MyBase.New(DBParams, "viewClienteFidelity", "IDClienteFid")
@@ -79,32 +110,51 @@ Namespace TPFidelity
 
         ''' <summary>The member; defaults (ID -1) when there is none.</summary>
         Public Function GetItem(ByVal ID As Integer) As ClienteFid
-            Dim c As ClienteFid = Nothing
-            c.SetDefault()
-            Dim o As ValueType = c ' not Object: VB would copy the boxed structure on each SetValue call
-            For Each r As DataRow In Db.GetDataTable("SELECT * FROM ClienteFidelity WHERE IDClienteFid = @p0", ID).Rows
-                c.ID = ID
-                o = c
-                For Each f As FieldInfo In Campi
-                    If Not IsDBNull(r(f.Name)) Then f.SetValue(o, If(f.FieldType.IsEnum, [Enum].ToObject(f.FieldType, r(f.Name)), Convert.ChangeType(r(f.Name), f.FieldType)))
-                Next
+            Dim AnaFid As ClienteFid = Nothing
+            AnaFid.SetDefault()
+            For Each Riga As DataRow In Db.GetDataTable("SELECT * FROM ClienteFidelity WHERE IDClienteFid = @p0", ID).Rows
+                AnaFid.ID = ID
+                AnaFid.CodTitolo = CType(CInt(Riga("CodTitolo")), Titolo)
+                AnaFid.Nome = Riga("Nome").ToString()
+                AnaFid.Cognome = Riga("Cognome").ToString()
+                AnaFid.CodSesso = CType(CInt(Riga("CodSesso")), Sesso)
+                AnaFid.CodStatoCivile = CType(CInt(Riga("CodStatoCivile")), StatoCivile)
+                AnaFid.CodLivelloIstruzione = CType(CInt(Riga("CodLivelloIstruzione")), LivelloIstruzione)
+                AnaFid.CodProfessione = CType(CInt(Riga("CodProfessione")), Professione)
+                AnaFid.Telefono1 = Riga("Telefono1").ToString()
+                AnaFid.Telefono2 = Riga("Telefono2").ToString()
+                AnaFid.TelMobile = Riga("TelMobile").ToString()
+                AnaFid.IndirizzoEMail = Riga("IndirizzoEMail").ToString()
+                AnaFid.Indirizzo = Riga("Indirizzo").ToString()
+                AnaFid.Citta = Riga("Citta").ToString()
+                AnaFid.Prov = Riga("Prov").ToString()
+                AnaFid.CAP = Riga("CAP").ToString()
+                AnaFid.DataNascita = CDate(Riga("DataNascita"))
+                AnaFid.CittaNascita = Riga("CittaNascita").ToString()
+                AnaFid.Nota = Riga("Nota").ToString()
             Next
-            Return CType(o, ClienteFid)
-        End Function
-
-        Private Shared Function Valori(ByVal Item As ClienteFid) As Object()
-            Return Campi.Select(Function(f) If(f.FieldType.IsEnum, Convert.ToInt32(f.GetValue(Item)), f.GetValue(Item))).ToArray()
+            Return AnaFid
         End Function
 
         ''' <summary>Inserts the member and sets its new ID into Item.</summary>
         Public Sub AddItem(ByRef Item As ClienteFid)
-            Item.ID = Db.ExecuteInsert("INSERT INTO ClienteFidelity (" & String.Join(",", Campi.Select(Function(f) f.Name)) & ") VALUES (" &
-                                       String.Join(",", Campi.Select(Function(f, i) "@p" & i)) & ")", Valori(Item))
+            Item.ID = Db.ExecuteInsert("INSERT INTO ClienteFidelity (CodTitolo, Nome, Cognome, CodSesso, CodStatoCivile, CodLivelloIstruzione, CodProfessione, " &
+                                       "Telefono1, Telefono2, TelMobile, IndirizzoEMail, Indirizzo, Citta, Prov, CAP, DataNascita, CittaNascita, Nota) " &
+                                       "VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11, @p12, @p13, @p14, @p15, @p16, @p17)",
+                                       CInt(Item.CodTitolo), Item.Nome, Item.Cognome, CInt(Item.CodSesso), CInt(Item.CodStatoCivile),
+                                       CInt(Item.CodLivelloIstruzione), CInt(Item.CodProfessione), Item.Telefono1, Item.Telefono2, Item.TelMobile,
+                                       Item.IndirizzoEMail, Item.Indirizzo, Item.Citta, Item.Prov, Item.CAP, Item.DataNascita, Item.CittaNascita, Item.Nota)
         End Sub
 
         Public Sub UpdItem(ByVal Item As ClienteFid)
-            Db.ExecuteNonQuery("UPDATE ClienteFidelity SET " & String.Join(",", Campi.Select(Function(f, i) f.Name & " = @p" & i)) &
-                               " WHERE IDClienteFid = @p" & Campi.Length, Valori(Item).Concat({Item.ID}).ToArray())
+            Db.ExecuteNonQuery("UPDATE ClienteFidelity SET CodTitolo = @p0, Nome = @p1, Cognome = @p2, CodSesso = @p3, CodStatoCivile = @p4, " &
+                               "CodLivelloIstruzione = @p5, CodProfessione = @p6, Telefono1 = @p7, Telefono2 = @p8, TelMobile = @p9, IndirizzoEMail = @p10, " &
+                               "Indirizzo = @p11, Citta = @p12, Prov = @p13, CAP = @p14, DataNascita = @p15, CittaNascita = @p16, Nota = @p17 " &
+                               "WHERE IDClienteFid = @p18",
+                               CInt(Item.CodTitolo), Item.Nome, Item.Cognome, CInt(Item.CodSesso), CInt(Item.CodStatoCivile),
+                               CInt(Item.CodLivelloIstruzione), CInt(Item.CodProfessione), Item.Telefono1, Item.Telefono2, Item.TelMobile,
+                               Item.IndirizzoEMail, Item.Indirizzo, Item.Citta, Item.Prov, Item.CAP, Item.DataNascita, Item.CittaNascita, Item.Nota,
+                               Item.ID)
         End Sub
 
         ''' <summary>Deletes the member and its consents (the caller dissociates its cards first).</summary>
