@@ -8,7 +8,11 @@ Namespace TPFidelity
         Inherits TPAnag.AnagBase
 
         Public Enum Stato
-            NonAttiva = 0 : Attiva = 1 : Bloccata = 2 : Sostituita = 3 : Annullata = 4
+            NonAttiva = 0
+            Attiva = 1
+            Bloccata = 2
+            Sostituita = 3
+            Annullata = 4
         End Enum
 
         Public Enum ReplaceResult
@@ -180,31 +184,31 @@ Namespace TPFidelity
                 "(SELECT COUNT(*) FROM AccumulatoreFidelity_Saldo s JOIN AccumulatoreFidelity a ON a.IDAccumulatoreFid = s.IDAccumulatoreFid " &
                 "JOIN RaccoltaFid r ON r.IDRaccoltaFid = a.IDRaccoltaFid WHERE s.IDTessFid = t.IDTessFid AND r.DataFine >= CURDATE()) AS SaldiValidi " &
                 "FROM TesseraFidelity t JOIN CategoriaTessFid c ON c.IDCategoriaTessFid = t.IDCategoriaTessFid WHERE t.Codice = @p0 AND (@p1 IS NULL OR FIND_IN_SET(t.IDPV, @p1) > 0)"
-            Dim o As DataRow = Db.GetDataTable(sql, OldCode, pv).AsEnumerable().FirstOrDefault()
-            If o Is Nothing Then Return ReplaceResult.OldCardNotFound
-            If CInt(o("Stato")) = Stato.Bloccata Then Return ReplaceResult.CardReplaceBlackListed
-            If CInt(o("Stato")) <> Stato.Attiva Then Return ReplaceResult.OldCardInError
-            If Not CBool(o("FLSostituibile")) Then Return ReplaceResult.NoCardReplace
-            If CInt(o("NumSostituzioni")) >= CInt(o("MaxSostituzioni")) Then Return ReplaceResult.CardReplaceLimitExceed
-            Dim n As DataRow = Db.GetDataTable(sql, NewCode, pv).AsEnumerable().FirstOrDefault()
-            If n Is Nothing Then Return ReplaceResult.NewCardNotFound
-            If CInt(n("IDTessFid")) = CInt(o("IDTessFid")) Then Return ReplaceResult.GenericError
-            If CInt(n("Stato")) <> Stato.Attiva Then Return ReplaceResult.NewCardInError
-            If CBool(n("Assegnata")) Then Return ReplaceResult.NewCardAlreadyAssigned
-            If CInt(n("SaldiValidi")) > 0 Then Return ReplaceResult.NewCardAssigned
+            Dim TesseraVecchia As DataRow = Db.GetDataTable(sql, OldCode, pv).AsEnumerable().FirstOrDefault()
+            If TesseraVecchia Is Nothing Then Return ReplaceResult.OldCardNotFound
+            If CInt(TesseraVecchia("Stato")) = Stato.Bloccata Then Return ReplaceResult.CardReplaceBlackListed
+            If CInt(TesseraVecchia("Stato")) <> Stato.Attiva Then Return ReplaceResult.OldCardInError
+            If Not CBool(TesseraVecchia("FLSostituibile")) Then Return ReplaceResult.NoCardReplace
+            If CInt(TesseraVecchia("NumSostituzioni")) >= CInt(TesseraVecchia("MaxSostituzioni")) Then Return ReplaceResult.CardReplaceLimitExceed
+            Dim TesseraNuova As DataRow = Db.GetDataTable(sql, NewCode, pv).AsEnumerable().FirstOrDefault()
+            If TesseraNuova Is Nothing Then Return ReplaceResult.NewCardNotFound
+            If CInt(TesseraNuova("IDTessFid")) = CInt(TesseraVecchia("IDTessFid")) Then Return ReplaceResult.GenericError
+            If CInt(TesseraNuova("Stato")) <> Stato.Attiva Then Return ReplaceResult.NewCardInError
+            If CBool(TesseraNuova("Assegnata")) Then Return ReplaceResult.NewCardAlreadyAssigned
+            If CInt(TesseraNuova("SaldiValidi")) > 0 Then Return ReplaceResult.NewCardAssigned
 
-            Const S As String = "SaldoInternoTotale,SaldoManualeTotale,SaldoCircolaritaTotale,SaldoPrenotatiTotale,SaldoUtilizzatiTotale"
-            Const T As String = "AccumulatoreFidelity_Saldo"
+            Const ColonneSaldi As String = "SaldoInternoTotale,SaldoManualeTotale,SaldoCircolaritaTotale,SaldoPrenotatiTotale,SaldoUtilizzatiTotale"
+            Const TabellaSaldi As String = "AccumulatoreFidelity_Saldo"
             Db.BeginTransaction()
             Try
                 Db.ExecuteNonQuery("UPDATE TesseraFidelity n JOIN TesseraFidelity o ON o.IDTessFid = @p0 SET n.IDClienteFid = o.IDClienteFid, n.IDTessFidMadre = o.IDTessFid, " &
                                    "n.NumSostituzioni = o.NumSostituzioni + 1, n.DataEmissione = NOW(), n.FLModificato = 1, n.IDPV = COALESCE(@p2, n.IDPV) WHERE n.IDTessFid = @p1",
-                                   o("IDTessFid"), n("IDTessFid"), IDPV)
-                Db.ExecuteNonQuery("UPDATE TesseraFidelity SET IDClienteFid = NULL, Stato = @p1, FLModificato = 1 WHERE IDTessFid = @p0", o("IDTessFid"), CInt(Stato.Sostituita))
-                Db.ExecuteNonQuery("INSERT INTO " & T & " (IDTessFid,IDAccumulatoreFid,FLSaldoCasse,DataPrimaSpesa,DataUltimaSpesa," & S & ") SELECT @p1,s.IDAccumulatoreFid,s.FLSaldoCasse," &
-                                   "s.DataPrimaSpesa,s.DataUltimaSpesa,s." & S.Replace(",", ",s.") & " FROM " & T & " s WHERE s.IDTessFid = @p0 ON DUPLICATE KEY UPDATE " &
-                                   String.Join(",", S.Split(","c).Select(Function(c) T & "." & c & " = " & T & "." & c & " + VALUES(" & c & ")")), o("IDTessFid"), n("IDTessFid"))
-                Db.ExecuteNonQuery("DELETE FROM " & T & " WHERE IDTessFid = @p0", o("IDTessFid"))
+                                   TesseraVecchia("IDTessFid"), TesseraNuova("IDTessFid"), IDPV)
+                Db.ExecuteNonQuery("UPDATE TesseraFidelity SET IDClienteFid = NULL, Stato = @p1, FLModificato = 1 WHERE IDTessFid = @p0", TesseraVecchia("IDTessFid"), CInt(Stato.Sostituita))
+                Db.ExecuteNonQuery("INSERT INTO " & TabellaSaldi & " (IDTessFid,IDAccumulatoreFid,FLSaldoCasse,DataPrimaSpesa,DataUltimaSpesa," & ColonneSaldi & ") SELECT @p1,s.IDAccumulatoreFid,s.FLSaldoCasse," &
+                                   "s.DataPrimaSpesa,s.DataUltimaSpesa,s." & ColonneSaldi.Replace(",", ",s.") & " FROM " & TabellaSaldi & " s WHERE s.IDTessFid = @p0 ON DUPLICATE KEY UPDATE " &
+                                   String.Join(",", ColonneSaldi.Split(","c).Select(Function(Colonna) TabellaSaldi & "." & Colonna & " = " & TabellaSaldi & "." & Colonna & " + VALUES(" & Colonna & ")")), TesseraVecchia("IDTessFid"), TesseraNuova("IDTessFid"))
+                Db.ExecuteNonQuery("DELETE FROM " & TabellaSaldi & " WHERE IDTessFid = @p0", TesseraVecchia("IDTessFid"))
                 Db.CommitTransaction()
             Catch
                 Db.RollbackTransaction()
