@@ -1,6 +1,6 @@
 ' Stand-in for the commercial Telerik.Web.UI suite (controls other than the grid): plain Web Forms controls, full postbacks, no AJAX.
 ' Markup: <telerik:RadComboBox><Items><telerik:RadComboBoxItem Text Value /></Items> (AppendDataBoundItems keeps them on DataBind);
-' <telerik:RadToolBar OnClientButtonClicking="fn"><Items><telerik:RadToolBarButton Value Text ImageUrl IsSeparator /></Items>;
+' <telerik:RadToolBar OnClientButtonClicking="fn"><Items><telerik:RadToolBarButton Value Text IsSeparator /></Items>;
 ' <telerik:RadWindow Title Width Height Modal VisibleOnPageLoad NavigateUrl OnClientClose="fn"><ContentTemplate>…</ContentTemplate>;
 ' <telerik:RadButton AutoPostBack="false" OnClientClicking="fn" OnClientClicked="fn" />;
 ' <telerik:RadTileList><Groups><telerik:TileGroup><telerik:RadContentTemplateTile NavigateUrl><ContentTemplate>… (a tile is a link).
@@ -404,7 +404,6 @@ End Class
 
 Public Class RadToolBarButton
     Inherits RadToolBarItem
-    Public Property ImageUrl As String
     Public Property IsSeparator As Boolean
 End Class
 
@@ -466,8 +465,7 @@ Public Class RadToolBar
             Dim click As String = "return false"
             If IsEnabled Then click = String.Format("if(Rad.t(this,'{0}','{1}','{2}')){3};return false", OnClientButtonClicking,
                 HttpUtility.JavaScriptStringEncode(Items(i).Value), HttpUtility.JavaScriptStringEncode(Items(i).Text), Page.ClientScript.GetPostBackEventReference(Me, i.ToString))
-            Dim img As String = If(b Is Nothing OrElse String.IsNullOrEmpty(b.ImageUrl), "", String.Format("<img src=""{0}"" alt="""" />", Enc(ResolveUrl(b.ImageUrl))))
-            w.Write("<a href=""#"" class=""{0}"" onclick=""{1}"">{2}{3}</a>", If(IsEnabled, "rtbB", "rtbB rtbD"), Enc(click), img, Items(i).Text)
+            w.Write("<a href=""#"" class=""{0}"" onclick=""{1}"">{2}</a>", If(IsEnabled, "rtbB", "rtbB rtbD"), Enc(click), Items(i).Text)
         Next
         w.Write("</div>")
     End Sub

@@ -212,11 +212,9 @@ End Class
 
 Public Class GridCommandEventArgs
     Inherits GridItemEventArgs
-    Public Sub New(item As GridItem, commandName As String)
+    Public Sub New(item As GridItem)
         MyBase.New(item)
-        Me.CommandName = commandName
     End Sub
-    Public ReadOnly Property CommandName As String
 End Class
 
 Public Class GridDetailTableDataBindEventArgs

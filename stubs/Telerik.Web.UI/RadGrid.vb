@@ -158,7 +158,7 @@ Public Class RadGrid
                 Rebind()
             Case "Update"
                 EnsureBound()
-                RaiseEvent UpdateCommand(Me, New GridCommandEventArgs(_items(CInt(arg)), "Update"))
+                RaiseEvent UpdateCommand(Me, New GridCommandEventArgs(_items(CInt(arg))))
                 EditIndex = -1
                 Rebind()
         End Select
