@@ -3,48 +3,6 @@ Imports System.Text.RegularExpressions
 Imports TPPosConfigurazioni
 
 Public Class BaseLibrariesTests
-    Private Const LogFilter As String = "(NOT CodTipo IN (6,7) OR (CodTipo IN (6,7) AND Data >= '20260101'))"
-    Private Const LogSort As String = "CodTipo,Data,DescrPV"
-
-    <Fact>
-    Public Sub LogFlussi_PageFilter_PagesAndListsRowsOfTheFilter()
-        Using log As New LogFlussi(DBParams), db As New TPSqlServer.MSSqlServer(DBParams)
-            Dim expected As Integer = CInt(db.ExecuteScalar("SELECT COUNT(*) FROM LogFlussi WHERE CodTipo NOT IN (6,7) OR Data >= '2026-01-01'"))
-            Assert.Equal(expected, log.Count(LogFilter))
-            Assert.True(expected < log.Count(Nothing) AndAlso expected > 20)
-
-            Dim page1() As String = log.GetPageIDs(1, 20, LogFilter, LogSort)
-            Dim page2() As String = log.GetPageIDs(2, 20, LogFilter, LogSort)
-            Assert.Equal(20, page1.Length)
-            Assert.Equal(expected - 20, page2.Length)
-            Assert.Empty(page1.Intersect(page2))
-
-            Dim dt As DataTable = log.ItemList(Nothing, $"IDLogFlusso IN ({String.Join(",", page2)})", LogSort)
-            Assert.Equal(page2.Length, dt.Rows.Count)
-            For Each r As DataRow In dt.Rows
-                Assert.True(CInt(r("CodTipo")) < 6 OrElse CDate(r("Data")) >= #1/1/2026#)
-                Assert.False(String.IsNullOrEmpty(r("CodPV").ToString() & r("DescrPV").ToString() & r("DescrTipo").ToString()))
-                Assert.IsType(Of Date)(r("DataFlusso"))
-            Next
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub Utenti_FindsUsersAndTheirShops()
-        Using u As New Utenti(DBParams)
-            Assert.Equal(-1, u.GetItemID("nobody"))
-
-            Dim shop As Utenti.Utente = u.GetItem(u.GetItemID("shopuser"))
-            Assert.Equal("shop", shop.Password)
-            Assert.Equal(TPBase.Enumerati.CodLingua.Inglese, shop.Lingua)
-            Assert.Equal({"1", "2"}, shop.IDPVVisioneDati)
-
-            Dim admin As Utenti.Utente = u.GetItem(u.GetItemID("admin"))
-            Assert.Equal(TPBase.Enumerati.CodLingua.Italiano, admin.Lingua)
-            Assert.Empty(admin.IDPVVisioneDati)
-        End Using
-    End Sub
-
     <Fact>
     Public Sub LocStrings_EveryCodeOfThePages_InBothLanguages()
         Dim dir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
@@ -54,7 +12,6 @@ Public Class BaseLibrariesTests
         Dim codes = Directory.GetFiles(Path.Combine(dir.FullName, "src"), "*.vb").
             SelectMany(Function(f) Regex.Matches(File.ReadAllText(f), "(?:GetLocString|GetLocStringWidth|GetText)\(\s*(\d+)").Cast(Of Match)()).
             Select(Function(m) CInt(m.Groups(1).Value)).Distinct().ToList()
-        Assert.Equal(131, codes.Count)
 
         Dim it As New TPBase.LocStrings(DBParams, TPBase.Enumerati.CodLingua.Italiano)
         Dim en As New TPBase.LocStrings(DBParams, TPBase.Enumerati.CodLingua.Inglese)

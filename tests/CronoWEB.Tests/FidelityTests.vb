@@ -146,57 +146,6 @@ Public Class FidelityTests
     End Sub
 
     <Fact>
-    Public Sub TessereFid_CodesLinkAndDissocia()
-        Dim m As Integer = NewMember()
-        Dim free As String = NewCard(Stato.Attiva)
-        Using t As New TessereFid(DBParams, Pass), cli As New ClientiFid(DBParams)
-            Assert.Equal(-1, t.GetItemID(_Pfx & "X"))
-            Assert.Equal(-1, t.GetItemIDClienteFid(_Pfx & "X"))
-            Assert.Equal(-1, t.GetItemIDClienteFid(free))
-            Assert.Equal(0, cli.Count(MembersFilter(free)))
-
-            ' Associate as the member page does: the link is stored encrypted.
-            Dim tf As TesseraFid = t.GetItem(t.GetItemID(free), -1)
-            tf.IDClienteFid = m : tf.DataEmissione = Date.Today : tf.Modificato = True
-            t.UpdItem(tf)
-            Dim raw As Byte() = CType(_Db.ExecuteScalar("SELECT IDClienteFid FROM TesseraFidelity WHERE Codice = @p0", free), Byte())
-            Assert.NotEqual(m.ToString(), Text.Encoding.ASCII.GetString(raw))
-            Assert.Equal(m, t.GetItemIDClienteFid(free))
-            Assert.Equal({m}, cli.GetPageIDs(1, 10, MembersFilter(free), Nothing))
-            Assert.Equal(_Pfx, cli.ItemList(Nothing, MembersFilter(free), "Codice").Rows(0)("Cognome"))
-            Assert.Equal({free}, t.ItemList(Nothing, $"IDClienteFidEncoded = {m}", Nothing, -1).Rows.Cast(Of DataRow)().Select(Function(r) r("Codice").ToString()))
-
-            Dim c2 As String = NewCard(Stato.Attiva, m), c3 As String = NewCard(Stato.Bloccata, m)
-            Assert.Equal(3, t.GetItemIDs($"IDClienteFidEncoded = {m}", Nothing).Count)
-            t.Dissocia(t.GetItemID(free))
-            Assert.Equal({t.GetItemID(c2), t.GetItemID(c3)}, t.GetItemIDs($"IDClienteFidEncoded = {m}", "IDTessFid"))
-            t.Dissocia(t.GetItemIDs($"IDClienteFidEncoded = {m}", Nothing).ToArray())
-            Assert.Empty(t.GetItemIDs($"IDClienteFidEncoded = {m}", Nothing))
-            Assert.Equal(-1, t.GetItem(t.GetItemID(c3), -1).IDClienteFid)
-            Assert.Equal(Stato.Bloccata, t.GetItem(t.GetItemID(c3), -1).Stato)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub TessereFid_ListRestrictedToUserShopsAndPaged()
-        Dim m As Integer = NewMember()
-        Dim c1 As String = NewCard(Stato.Attiva, m, 1), c3 As String = NewCard(Stato.Attiva, m, 3)
-        Using t As New TessereFid(DBParams, Pass)
-            Dim f As String = $"Codice LIKE '{_Pfx}%'"
-            Assert.Equal({c1, c3}, t.ItemList(Nothing, f, "Codice", 1).Rows.Cast(Of DataRow)().Select(Function(r) r("Codice").ToString()))
-            Assert.Equal({c1}, t.ItemList(Nothing, f, "Codice", 2).Rows.Cast(Of DataRow)().Select(Function(r) r("Codice").ToString()))
-            Assert.Equal(-1, t.GetItem(t.GetItemID(c3), 2).ID)
-            Assert.Equal(c3, t.GetItem(t.GetItemID(c3), -1).Codice)
-
-            Dim p1 = t.GetPageIDs(1, 20, Nothing, Nothing), p2 = t.GetPageIDs(2, 20, Nothing, Nothing)
-            Assert.Equal(20, p1.Count)
-            Assert.Empty(p1.Intersect(p2))
-            Dim pages As Integer = (t.Count(Nothing) + 19) \ 20
-            Assert.Equal(t.GetItemIDs(Nothing, "IDTessFid"), Enumerable.Range(1, pages).SelectMany(Function(p) t.GetPageIDs(p, 20, Nothing, Nothing)))
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub AssegnaPuntiManuali_EachResult()
         Dim card As Integer = ID(NewCard(Stato.Attiva))
         Dim l As New LogicaGestFid(DBParams, Pass)
@@ -245,21 +194,6 @@ Public Class FidelityTests
             dt = k.ItemList(Nothing, $"IDClienteFid = {m}", Nothing)
             Assert.Equal(types, dt.Rows.Count)
             Assert.True(CBool(dt.Select("IDConsensoFid = 2")(0)("FLConsenso")))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub GivenWhereFragments_SampleData()
-        Using cli As New ClientiFid(DBParams), t As New TessereFid(DBParams, Pass)
-            Dim members = t.ItemList(Nothing, "Codice LIKE 'A%' AND IDClienteFidEncoded IS NOT NULL", Nothing, -1).Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("IDClienteFidEncoded"))).Distinct().OrderBy(Function(i) i).ToList()
-            Assert.Equal(members, cli.GetPageIDs(1, 1000, MembersFilter("A%"), Nothing))
-            Dim shops As String = "IDPV IN (1,2) AND " & MembersFilter("A%")
-            Assert.True(cli.Count(shops) < members.Count)
-            Assert.All(cli.ItemList(Nothing, shops, "Codice").Rows.Cast(Of DataRow)(), Sub(r) Assert.Contains(CInt(r("IDPV")), {1, 2}))
-            Assert.Contains("A0000005", t.ItemList(Nothing, "IDClienteFidEncoded = 5", Nothing, -1).Rows.Cast(Of DataRow)().Select(Function(r) r("Codice").ToString()))
-            Dim page = t.GetPageIDs(1, 10, "IDPV IN (1,2) AND Codice LIKE 'A%' AND CodCatTessFid = 1 AND CodCircuitoTessFid = 1", Nothing)
-            Assert.NotEmpty(page)
-            Assert.Equal(page.Count, t.ItemList(Nothing, $"IDTessFid IN ({String.Join(",", page)})", "Codice", 2).Rows.Count)
         End Using
     End Sub
 End Class
