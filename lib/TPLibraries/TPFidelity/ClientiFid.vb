@@ -136,14 +136,19 @@ Namespace TPFidelity
             Return AnaFid
         End Function
 
+        ''' <summary>The values of the ClienteFidelity columns that AddItem and UpdItem write, in the order of their parameters @p0..@p17.</summary>
+        Private Shared Function Valori(ByVal Item As ClienteFid) As Object()
+            Return New Object() {CInt(Item.CodTitolo), Item.Nome, Item.Cognome, CInt(Item.CodSesso), CInt(Item.CodStatoCivile),
+                                 CInt(Item.CodLivelloIstruzione), CInt(Item.CodProfessione), Item.Telefono1, Item.Telefono2, Item.TelMobile,
+                                 Item.IndirizzoEMail, Item.Indirizzo, Item.Citta, Item.Prov, Item.CAP, Item.DataNascita, Item.CittaNascita, Item.Nota}
+        End Function
+
         ''' <summary>Inserts the member and sets its new ID into Item.</summary>
         Public Sub AddItem(ByRef Item As ClienteFid)
             Item.ID = Db.ExecuteInsert("INSERT INTO ClienteFidelity (CodTitolo, Nome, Cognome, CodSesso, CodStatoCivile, CodLivelloIstruzione, CodProfessione, " &
                                        "Telefono1, Telefono2, TelMobile, IndirizzoEMail, Indirizzo, Citta, Prov, CAP, DataNascita, CittaNascita, Nota) " &
                                        "VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11, @p12, @p13, @p14, @p15, @p16, @p17)",
-                                       CInt(Item.CodTitolo), Item.Nome, Item.Cognome, CInt(Item.CodSesso), CInt(Item.CodStatoCivile),
-                                       CInt(Item.CodLivelloIstruzione), CInt(Item.CodProfessione), Item.Telefono1, Item.Telefono2, Item.TelMobile,
-                                       Item.IndirizzoEMail, Item.Indirizzo, Item.Citta, Item.Prov, Item.CAP, Item.DataNascita, Item.CittaNascita, Item.Nota)
+                                       Valori(Item))
         End Sub
 
         Public Sub UpdItem(ByVal Item As ClienteFid)
@@ -151,10 +156,7 @@ Namespace TPFidelity
                                "CodLivelloIstruzione = @p5, CodProfessione = @p6, Telefono1 = @p7, Telefono2 = @p8, TelMobile = @p9, IndirizzoEMail = @p10, " &
                                "Indirizzo = @p11, Citta = @p12, Prov = @p13, CAP = @p14, DataNascita = @p15, CittaNascita = @p16, Nota = @p17 " &
                                "WHERE IDClienteFid = @p18",
-                               CInt(Item.CodTitolo), Item.Nome, Item.Cognome, CInt(Item.CodSesso), CInt(Item.CodStatoCivile),
-                               CInt(Item.CodLivelloIstruzione), CInt(Item.CodProfessione), Item.Telefono1, Item.Telefono2, Item.TelMobile,
-                               Item.IndirizzoEMail, Item.Indirizzo, Item.Citta, Item.Prov, Item.CAP, Item.DataNascita, Item.CittaNascita, Item.Nota,
-                               Item.ID)
+                               Valori(Item).Concat({Item.ID}).ToArray())
         End Sub
 
         ''' <summary>Deletes the member and its consents (the caller dissociates its cards first).</summary>
