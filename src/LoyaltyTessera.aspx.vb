@@ -173,7 +173,7 @@ Partial Class LoyaltyTessera
 
             Using objTessFid As New TPFidelity.TessereFid(My.Settings.DBParams, StringID)
                 Dim tmpValue As TPFidelity.TessereFid.TesseraFid = objTessFid.GetItem(IDTessFid, IDUtente)
-                lblInfo.Text = String.Format("{0} ({1})<br/>{2}{3}{4}", tmpValue.Codice, tmpValue.DescrStato, tmpValue.Nome, Space(1), tmpValue.Cognome)
+                lblInfo.Text = String.Format("{0} ({1})<br/>{2}{3}{4}", Server.HtmlEncode(tmpValue.Codice), Server.HtmlEncode(tmpValue.DescrStato), Server.HtmlEncode(tmpValue.Nome), Space(1), Server.HtmlEncode(tmpValue.Cognome))
                 If tmpValue.IDPV <> -1 Then ddlPuntiVendita.SelectedValue = tmpValue.IDPV.ToString
                 ddlStato.SelectedValue = CType(tmpValue.Stato, Short).ToString("D")
                 ddlCategoria.SelectedValue = tmpValue.IDCategoriaTessFid.ToString

@@ -165,10 +165,12 @@ Public Class CardsPagesTests
     ''' <summary>The shop combo is enabled with CodGruppoPV off (the sample data); the setting is read once into Application state, so its other branch is not reachable over HTTP.</summary>
     <Fact>
     Public Sub CardFormShowsAndSavesTheCard()
-        Dim id = NewCard(1, NewMember())
+        Dim m = NewMember()
+        _Db.ExecuteNonQuery("UPDATE ClienteFidelity SET Nome = CONCAT(Nome, ' <Sud>') WHERE IDClienteFid = @p0", m)
+        Dim id = NewCard(1, m)
         Dim c = SiteClient.LoggedIn("admin", "admin")
         c.Get($"Protected/LoyaltyTessera.aspx?ID={id}&IDUtente=1&Language=1")
-        Assert.Contains($"{_Codes(id)} (Attiva)<br/>N{_Pfx} C{_Pfx}", c.Html)
+        Assert.Contains($"{_Codes(id)} (Attiva)<br/>N{_Pfx} &lt;Sud&gt; C{_Pfx}", c.Html)
         Assert.Equal({"1", "1", "1", "1", "2028-12-31"}, {"ddlPuntiVendita", "ddlStato", "ddlCategoria", "ddlCircuito", "rdpScadenza"}.Select(Function(f) c.Fields(f)))
         Assert.DoesNotMatch("<select name=""ddlPuntiVendita""[^>]*disabled", c.Html)
 
