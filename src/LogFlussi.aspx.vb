@@ -100,10 +100,10 @@ Partial Public Class LogFlussi
             If Not String.IsNullOrWhiteSpace(strFiltro) Then strFiltro += " AND "
             arrCodiciEsclusi = {TPPosConfigurazioni.LogFlussi.Tipo.Informativo_CancellazioneFlussoDaVPN_DaFarsi.ToString("D"), TPPosConfigurazioni.LogFlussi.Tipo.Informativo_CancellazioneFlussoDaVPN_InCorso.ToString("D")}
             ' The same rule as the start date applies here: only the VPN-cancellation types are
-            ' limited by the end date.
+            ' limited by the end date, whose whole day is included (before midnight of the next day).
             strFiltro += String.Concat("(NOT ", "CodTipo", " IN (", String.Join(",", arrCodiciEsclusi), ") OR ",
                                        "(", "CodTipo", " IN (", String.Join(",", arrCodiciEsclusi), ") AND ",
-                                       "Data", " <= '", dtFilterDataFine.SelectedDate.Value.ToString("yyyyMMdd"), "'))")
+                                       "Data", " < '", dtFilterDataFine.SelectedDate.Value.AddDays(1).ToString("yyyyMMdd"), "'))")
         End If
 
         ' The filter is kept in ViewState so that NeedDataSource on later postbacks uses it. With

@@ -65,7 +65,7 @@ Public Class LogAndReportsPagesTests
     <InlineData("2", "", "", "", "IDPV = 2")>
     <InlineData("", "1", "", "", "CodTipo <= 5")>
     <InlineData("", "2", "", "", "CodTipo IN (6,7)")>
-    <InlineData("", "", "2025-11-01", "2025-12-15", "CodTipo <= 5 OR Data >= '2025-11-01' AND Data < '2025-12-16'")>
+    <InlineData("", "", "2025-11-01", "2025-12-06", "CodTipo <= 5 OR Data >= '2025-11-01' AND Data < '2025-12-07'")>
     <InlineData("", "", "", "", "TRUE")>
     Public Sub FlowLogFilters(ByVal PV As String, ByVal Tipo As String, ByVal Dal As String, ByVal Al As String, ByVal Where As String)
         Dim c = Open("LogFlussi")
