@@ -111,6 +111,8 @@ Partial Public Class LogFlussi
         ' filter.
         ViewState("Filtro") = strFiltro
 
+        ' The data of the new filter starts from page 1, so the pager does as well.
+        gridLogs.CurrentPageIndex = 0
         gridLogs.Rebind()
     End Sub
 
@@ -153,7 +155,8 @@ Partial Public Class LogFlussi
     Private Sub gridLogs_PageIndexChanged(sender As Object, e As Telerik.Web.UI.GridPageChangedEventArgs) Handles gridLogs.PageIndexChanged
 
         ' The page number lives only in this field, which starts at 1 on every request, so any
-        ' rebind other than a page change, such as applying a filter, loads page 1.
+        ' rebind other than a page change loads page 1; applying a filter sets the grid's pager
+        ' back to page 1 to match.
         _intPageNum = e.NewPageIndex + 1
     End Sub
 

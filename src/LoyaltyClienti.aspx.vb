@@ -191,8 +191,9 @@ Public Class LoyaltyClienti
         End If
 
         ' A new filter always restarts from page 1, so a shorter result never opens on a page past
-        ' its end.
+        ' its end; the grid's pager is set back to the first page with it.
         Me.ViewState("GridPageNum") = 1
+        Me.rgClienti.CurrentPageIndex = 0
         Me.ViewState("Filtro") = where
         Me.rgClienti.Rebind()
     End Sub

@@ -210,8 +210,10 @@ Public Class LoyaltyTessere
         End If
 
         ' A new filter may match fewer pages than the current one, so paging restarts from the
-        ' first page. NeedDataSource reads GridPageNum and Filtro back during the Rebind.
+        ' first page, in GridPageNum and in the grid's pager. NeedDataSource reads GridPageNum and
+        ' Filtro back during the Rebind.
         ViewState("GridPageNum") = 1
+        rgTessere.CurrentPageIndex = 0
         ViewState("Filtro") = oFilter
         rgTessere.Rebind()
     End Sub

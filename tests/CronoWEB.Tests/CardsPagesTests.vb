@@ -59,6 +59,9 @@ Public Class CardsPagesTests
         GridEvent(c, "Page:1")
         Assert.NotEmpty(Keys(c))
         Assert.Empty(Keys(c).Intersect(p1))
+        c.Click("rbFilterApplica")
+        Assert.Equal(p1, Keys(c))
+        Assert.Contains("<b>1</b>", c.Html)
 
         Dim s = Open("shopuser", "shop")
         Dim own As Integer = CInt(_Db.ExecuteScalar("SELECT COUNT(*) FROM TesseraFidelity WHERE IDPV IN (1, 2)"))

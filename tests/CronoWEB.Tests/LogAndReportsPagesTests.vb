@@ -56,6 +56,9 @@ Public Class LogAndReportsPagesTests
         Dim all = AllRows(c)
         Assert.Equal(Expected("CodTipo IN (1,2,3,4,5)"), all.Select(Function(r) r.ID).OrderBy(Function(i) i))
         Assert.All(all, Sub(r) Assert.True(r.Red AndAlso r.Icon))
+        ' A filter applied from the last page shows its first page, and so does the pager.
+        Filter(c, "", "1", "", "")
+        Assert.Contains("<b>1</b>", c.Html)
         Filter(c, "", "2", "", "")
         Assert.NotEmpty(Rows(c))
         Assert.All(Rows(c), Sub(r) Assert.False(r.Red OrElse r.Icon))

@@ -70,6 +70,8 @@ Public Class MembersPagesTests
         Assert.Equal(ids("", 0), Keys(c, "rgClienti"))
         c.Post("__EVENTTARGET", Target(c, "rgClienti"), "__EVENTARGUMENT", "Page:1")
         Assert.Equal(ids("", 1), Keys(c, "rgClienti"))
+        Assert.Equal(ids("", 0), Filter(c))
+        Assert.Contains("<b>1</b>", c.Html)
         Dim seen = Keys(List("shopuser", "shop"), "rgClienti")
         Assert.NotEmpty(seen)
         Assert.Equal(ids(" WHERE IDPV IN (1,2)", 0), seen)
