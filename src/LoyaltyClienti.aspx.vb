@@ -471,7 +471,7 @@ Public Class LoyaltyClienti
     Private Sub Page_Init(sender As Object, e As System.EventArgs) Handles Me.Init
 
         If _PageMethods.CheckSessionTimeout(Session) Then
-            Response.Redirect("~\Login.aspx?ReturnUrl=~%2fProtected%2fLoyaltyTessere.aspx")
+            Response.Redirect("~\Login.aspx?ReturnUrl=~%2fProtected%2fLoyaltyClienti.aspx")
             Return
         End If
 

@@ -25,4 +25,13 @@ Public Class LoginTests
         c.Get("Protected/LoyaltyClienti.aspx")
         Assert.Contains("Login.aspx?ReturnUrl=", c.Url)
     End Sub
+
+    <Fact>
+    Public Sub ExpiredSessionLeadsBackToTheMembersPageAfterLogin()
+        Dim c = SiteClient.LoggedIn("admin", "admin")
+        c.EndSession()
+        c.Get("Protected/LoyaltyClienti.aspx")
+        c.Click("rbConferma", "txtUserName", "admin", "txtUserPwd", "admin")
+        Assert.EndsWith("/Protected/LoyaltyClienti.aspx", c.Url)
+    End Sub
 End Class

@@ -89,6 +89,11 @@ Public Class SiteClient
         Return Post({"__EVENTTARGET", ControlName(Id), "__EVENTARGUMENT", ""}.Concat(Values).ToArray())
     End Function
 
+    ''' <summary>Forgets the session cookie, as when the session has timed out on the server.</summary>
+    Public Sub EndSession()
+        _Cookies.GetCookies(New Uri(BaseUrl))("ASP.NET_SessionId").Expired = True
+    End Sub
+
     Public Shared Function LoggedIn(ByVal User As String, ByVal Password As String) As SiteClient
         Dim c As New SiteClient
         c.Get("Login.aspx")
