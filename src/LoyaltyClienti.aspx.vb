@@ -504,6 +504,11 @@ Public Class LoyaltyClienti
         ApplicaFiltro()
 
     End Sub
+
+    Private Sub Page_Unload(sender As Object, e As System.EventArgs) Handles Me.Unload
+        ' Releases the cards' data object that the detail binds of this request shared.
+        If _TessereFid IsNot Nothing Then _TessereFid.Dispose()
+    End Sub
 #End Region
 
 End Class

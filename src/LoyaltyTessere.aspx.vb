@@ -643,6 +643,11 @@ Public Class LoyaltyTessere
         End If
     End Sub
 
+    Private Sub Page_Unload(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Unload
+        'rilascio l'oggetto dei saldi condiviso dai dettagli espansi nella richiesta.
+        If _AccumulatoreSaldi IsNot Nothing Then _AccumulatoreSaldi.Dispose()
+    End Sub
+
 #End Region
 
 End Class
