@@ -144,28 +144,30 @@ Public Class Reports
     ''' </summary>
     Private Sub ShowReport(ByVal ReportFullFileName As String, ByVal ReportParams As ReportParam(), Optional ByVal NumCopie As Int16 = 1)
         ' The timestamp has 17 digits, so Long.Parse cannot overflow: Long holds up to 19 digits.
-        ' The PDF name changes with the clock, down to the fifth fractional digit of the second.
-        Dim RelPDFFileName As String = String.Format("~/RptFiles/RPT{0}.pdf", Base36Encode(Long.Parse(Now.ToString("yyMMddHHmmssfffff"))))
+        ' The PDF name changes with the clock, and the GUID after it keeps apart the names of
+        ' requests made within the same clock tick.
+        Dim RelPDFFileName As String = String.Format("~/RptFiles/RPT{0}{1}.pdf", Base36Encode(Long.Parse(Now.ToString("yyMMddHHmmssfffff"))), Guid.NewGuid().ToString("N"))
         Dim PDFFileName As String = Server.MapPath(RelPDFFileName)
 
-        Dim Report As New Report
+        Using Report As New Report
 
-        Report.Load(Server.MapPath(ReportFullFileName))
-        ' The .frx file must define at least one connection. The first one is always overwritten
-        ' with the application's connection string, so whatever string the report file stores is
-        ' never used.
-        Report.Report.Dictionary.Connections(0).ConnectionString = New TPSqlServer.MSSqlServer().GetConnString(My.Settings.DBParams)
+            Report.Load(Server.MapPath(ReportFullFileName))
+            ' The .frx file must define at least one connection. The first one is always overwritten
+            ' with the application's connection string, so whatever string the report file stores is
+            ' never used.
+            Report.Report.Dictionary.Connections(0).ConnectionString = New TPSqlServer.MSSqlServer().GetConnString(My.Settings.DBParams)
 
-        ' Parameters are set in array order. A repeated Name leaves the last value.
-        For Each RepParam As ReportParam In ReportParams
-            Report.Report.SetParameterValue(RepParam.Name, RepParam.Value)
-        Next
+            ' Parameters are set in array order. A repeated Name leaves the last value.
+            For Each RepParam As ReportParam In ReportParams
+                Report.Report.SetParameterValue(RepParam.Name, RepParam.Value)
+            Next
 
-        ' The export to PDFFileName runs only when Prepare returns True. OpenWindows below is
-        ' called with RelPDFFileName either way.
-        If Report.Prepare Then
-            Report.Export(New PDFExport, PDFFileName)
-        End If
+            ' The export to PDFFileName runs only when Prepare returns True. OpenWindows below is
+            ' called with RelPDFFileName either way.
+            If Report.Prepare Then
+                Report.Export(New PDFExport, PDFFileName)
+            End If
+        End Using
 
         Dim MA As New MetodiAccessori
         MA.OpenWindows(Me, RelPDFFileName)

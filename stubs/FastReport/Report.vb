@@ -16,6 +16,7 @@ Imports MySqlConnector
 Imports FastReport.Export
 
 Public Class Report
+    Implements IDisposable
 
     Friend Structure TextItem
         Public X, Y, Size As Double
@@ -111,6 +112,12 @@ Public Class Report
 
     Public Sub Export(ByVal Export As ExportBase, ByVal FileName As String)
         Export.Export(Me, FileName)
+    End Sub
+
+    ''' <summary>Drops the laid-out pages and the parameter values.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Pages.Clear()
+        Params.Clear()
     End Sub
 
 End Class
