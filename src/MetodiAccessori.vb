@@ -14,7 +14,7 @@ Public Class MetodiAccessori
                 strMsg = strMsg.Replace(C, "\" & C)
             Next
 
-            strMsg = strMsg.Replace(vbNewLine, " ").Trim
+            strMsg = strMsg.Replace(vbNewLine, " ").Replace(vbCr, " ").Replace(vbLf, " ").Replace("</", "<\/").Trim
 
             Page.ClientScript.RegisterStartupScript(Page.[GetType](), strKeyScript, String.Format("<script type=text/javascript> alert('{0}'); </SCRIPT>", strMsg))
         End If
