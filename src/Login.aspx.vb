@@ -4,10 +4,10 @@ Imports System.Web.Security
 Public Class Login
     Inherits System.Web.UI.Page
     Dim _Utente As TPPosConfigurazioni.Utenti.Utente = Nothing
-    Private _LogString As TPBase.LocStrings
+    Private _LocStrings As TPBase.LocStrings
 
     Private Function GetLocString(ByVal Codice As Integer) As String
-        If _LogString Is Nothing Then
+        If _LocStrings Is Nothing Then
             If Session("LocStrings") Is Nothing Then
                 Dim lingua As TPBase.Enumerati.CodLingua = TPBase.Enumerati.CodLingua.Italiano
                 If HttpContext.Current.Request.UserLanguages IsNot Nothing Then
@@ -15,18 +15,18 @@ Public Class Login
                         lingua = TPBase.Enumerati.CodLingua.Inglese
                     End If
                 End If
-                _LogString = New TPBase.LocStrings(My.Settings.DBParams, lingua)
-                Session("LocStrings") = _LogString
+                _LocStrings = New TPBase.LocStrings(My.Settings.DBParams, lingua)
+                Session("LocStrings") = _LocStrings
             Else
-                _LogString = CType(Session("LocStrings"), TPBase.LocStrings)
+                _LocStrings = CType(Session("LocStrings"), TPBase.LocStrings)
             End If
         End If
-        Return _LogString.GetText(Codice, Nothing)
+        Return _LocStrings.GetText(Codice, Nothing)
     End Function
 
     Private Function GetLocStringWidth(ByVal Codice As Integer) As Short
 
-        If _LogString Is Nothing Then
+        If _LocStrings Is Nothing Then
             If Session("LocStrings") Is Nothing Then
                 Dim lingua As TPBase.Enumerati.CodLingua = TPBase.Enumerati.CodLingua.Italiano
                 If HttpContext.Current.Request.UserLanguages IsNot Nothing Then
@@ -34,14 +34,14 @@ Public Class Login
                         lingua = TPBase.Enumerati.CodLingua.Inglese
                     End If
                 End If
-                _LogString = New TPBase.LocStrings(My.Settings.DBParams, lingua)
-                Session("LocStrings") = _LogString
+                _LocStrings = New TPBase.LocStrings(My.Settings.DBParams, lingua)
+                Session("LocStrings") = _LocStrings
             Else
-                _LogString = CType(Session("LocStrings"), TPBase.LocStrings)
+                _LocStrings = CType(Session("LocStrings"), TPBase.LocStrings)
             End If
         End If
 
-        Return _LogString.GetTextWidth(Codice)
+        Return _LocStrings.GetTextWidth(Codice)
     End Function
 
     Private Function AuthenticateUser() As Boolean
