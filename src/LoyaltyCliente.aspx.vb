@@ -48,10 +48,8 @@ Partial Public Class LoyaltyCliente
                 Me.imgDlgMsg.ImageUrl = "~/Images/Dialogs/Info48.png"
             Case MsgType.Warning
                 Me.imgDlgMsg.ImageUrl = "~/Images/Dialogs/Warning48.png"
-                Exit Select
             Case MsgType.Error
                 Me.imgDlgMsg.ImageUrl = "~/Images/Dialogs/Error48.png"
-                Exit Select
         End Select
         Me.rwDlgMsg.Width = 60 + MessageWidth
         Me.rwDlgMsg.Height = DialogHeight
@@ -103,7 +101,7 @@ Partial Public Class LoyaltyCliente
     End Sub
     Private Sub rgCards_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles rgCards.Init
         TPTelerikWebCode.RadGridLayout.Customize(Me.rgCards)
-        Dim ReadOnlyLanguage As TPBase.Enumerati.CodLingua = Me._PageMethods.GetLinguaUtente(Me.Session)
+        Dim Lang As TPBase.Enumerati.CodLingua = Me._PageMethods.GetLinguaUtente(Me.Session)
         Dim DataFields() As String = {"IDTessFid",
                                       "Codice",
                                       "DescrStatoTessFid",
@@ -112,10 +110,10 @@ Partial Public Class LoyaltyCliente
                                       "FullDescrPV",
                                       "CodTessFidMadre"}
         Dim ColWidths() As Short = {0, 120, 150, 150, 150, 200, 120}
-        Dim Labels() As String = {String.Empty, Me._PageMethods.GetLocString(10000004, ReadOnlyLanguage, Me.Session), Me._PageMethods.GetLocString(10000010, ReadOnlyLanguage, Me.Session), Me._PageMethods.GetLocString(10000011, ReadOnlyLanguage, Me.Session), Me._PageMethods.GetLocString(10000012, ReadOnlyLanguage, Me.Session), Me._PageMethods.GetLocString(10000008, ReadOnlyLanguage, Me.Session), Me._PageMethods.GetLocString(10000013, ReadOnlyLanguage, Me.Session)}
-        Dim UniqueName() As String = {String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty}
+        Dim Labels() As String = {String.Empty, Me._PageMethods.GetLocString(10000004, Lang, Me.Session), Me._PageMethods.GetLocString(10000010, Lang, Me.Session), Me._PageMethods.GetLocString(10000011, Lang, Me.Session), Me._PageMethods.GetLocString(10000012, Lang, Me.Session), Me._PageMethods.GetLocString(10000008, Lang, Me.Session), Me._PageMethods.GetLocString(10000013, Lang, Me.Session)}
+        Dim DataTypes() As String = {String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty}
         Dim IsEditableColumns(6) As Boolean
-        TPTelerikWebCode.RadGridLayout.ApplyStile(Me.rgCards.MasterTableView, DataFields, ColWidths, Labels, UniqueName, IsEditableColumns, False, -1, True, False, False, 20, True, Me._PageMethods.GetLocString(10000082, Me.Session), Nothing, False, False)
+        TPTelerikWebCode.RadGridLayout.ApplyStile(Me.rgCards.MasterTableView, DataFields, ColWidths, Labels, DataTypes, IsEditableColumns, False, -1, True, False, False, 20, True, Me._PageMethods.GetLocString(10000082, Me.Session), Nothing, False, False)
     End Sub
     ''' <summary>
     ''' Gestisce il databind/caricamento dei consensi
