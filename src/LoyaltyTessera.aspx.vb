@@ -85,7 +85,7 @@ Partial Class LoyaltyTessera
 
                 ddlPuntiVendita.DataValueField = Campi(0)
                 ddlPuntiVendita.DataTextField = Campi(2)
-                ddlPuntiVendita.DataSource = CType(objPV, TPAnag.AnagBase).ItemList(Campi, Filtro, "Descrizione")
+                ddlPuntiVendita.DataSource = objPV.ItemList(Campi, Filtro, "Descrizione")
                 ddlPuntiVendita.DataBind()
             End Using
         End If
@@ -110,11 +110,6 @@ Partial Class LoyaltyTessera
             ' Categoria
             If Not String.IsNullOrEmpty(ddlCategoria.SelectedValue) Then
                 tmpValue.IDCategoriaTessFid = CType(ddlCategoria.SelectedValue, Integer)
-            End If
-
-            ' Circuito
-            If Not String.IsNullOrEmpty(ddlCircuito.SelectedValue) Then
-                tmpValue.IDCircuitoTessFid = CType(ddlCircuito.SelectedValue, Integer)
             End If
 
             ' Circuito
