@@ -58,7 +58,7 @@ Partial Public Class LogFlussi
     '''<date>08/01/2018</date>
     Private Sub ApplicaFiltro()
         Dim strFiltro As String
-        Dim arrCodiciEsclusi() As String
+        Dim arrCodiciTipo() As String
 
         strFiltro = String.Empty
 
@@ -75,34 +75,34 @@ Partial Public Class LogFlussi
 
                 Case "1"
                     If Not String.IsNullOrWhiteSpace(strFiltro) Then strFiltro += " AND "
-                    arrCodiciEsclusi = {TPPosConfigurazioni.LogFlussi.Tipo.Importazione.ToString("D"), TPPosConfigurazioni.LogFlussi.Tipo.Esportazione.ToString("D"), TPPosConfigurazioni.LogFlussi.Tipo.RipristinoBackupPC.ToString("D"),
+                    arrCodiciTipo = {TPPosConfigurazioni.LogFlussi.Tipo.Importazione.ToString("D"), TPPosConfigurazioni.LogFlussi.Tipo.Esportazione.ToString("D"), TPPosConfigurazioni.LogFlussi.Tipo.RipristinoBackupPC.ToString("D"),
                                         TPPosConfigurazioni.LogFlussi.Tipo.BackupPC.ToString("D"), TPPosConfigurazioni.LogFlussi.Tipo.StoricoPrezzi_ScartatiItem.ToString("D")}
-                    strFiltro += String.Concat("CodTipo", " IN (", String.Join(",", arrCodiciEsclusi), ")")
+                    strFiltro += String.Concat("CodTipo", " IN (", String.Join(",", arrCodiciTipo), ")")
 
                 Case "2"
                     If Not String.IsNullOrWhiteSpace(strFiltro) Then strFiltro += " AND "
-                    arrCodiciEsclusi = {TPPosConfigurazioni.LogFlussi.Tipo.Informativo_CancellazioneFlussoDaVPN_DaFarsi.ToString("D"), TPPosConfigurazioni.LogFlussi.Tipo.Informativo_CancellazioneFlussoDaVPN_InCorso.ToString("D")}
-                    strFiltro += String.Concat("CodTipo", " IN (", String.Join(",", arrCodiciEsclusi), ")")
+                    arrCodiciTipo = {TPPosConfigurazioni.LogFlussi.Tipo.Informativo_CancellazioneFlussoDaVPN_DaFarsi.ToString("D"), TPPosConfigurazioni.LogFlussi.Tipo.Informativo_CancellazioneFlussoDaVPN_InCorso.ToString("D")}
+                    strFiltro += String.Concat("CodTipo", " IN (", String.Join(",", arrCodiciTipo), ")")
 
             End Select
         End If
 
         If dtFilterDataInizio.SelectedDate.HasValue Then
             If Not String.IsNullOrWhiteSpace(strFiltro) Then strFiltro += " AND "
-            arrCodiciEsclusi = {TPPosConfigurazioni.LogFlussi.Tipo.Informativo_CancellazioneFlussoDaVPN_DaFarsi.ToString("D"), TPPosConfigurazioni.LogFlussi.Tipo.Informativo_CancellazioneFlussoDaVPN_InCorso.ToString("D")}
+            arrCodiciTipo = {TPPosConfigurazioni.LogFlussi.Tipo.Informativo_CancellazioneFlussoDaVPN_DaFarsi.ToString("D"), TPPosConfigurazioni.LogFlussi.Tipo.Informativo_CancellazioneFlussoDaVPN_InCorso.ToString("D")}
             ' The start date restricts only the two VPN-cancellation types. Rows of any other type
             ' pass whatever their date. The date is sent as a yyyyMMdd string.
-            strFiltro += String.Concat("(NOT ", "CodTipo", " IN (", String.Join(",", arrCodiciEsclusi), ") OR ",
-                                       "(", "CodTipo", " IN (", String.Join(",", arrCodiciEsclusi), ") AND ",
+            strFiltro += String.Concat("(NOT ", "CodTipo", " IN (", String.Join(",", arrCodiciTipo), ") OR ",
+                                       "(", "CodTipo", " IN (", String.Join(",", arrCodiciTipo), ") AND ",
                                        "Data", " >= '", dtFilterDataInizio.SelectedDate.Value.ToString("yyyyMMdd"), "'))")
         End If
         If dtFilterDataFine.SelectedDate.HasValue Then
             If Not String.IsNullOrWhiteSpace(strFiltro) Then strFiltro += " AND "
-            arrCodiciEsclusi = {TPPosConfigurazioni.LogFlussi.Tipo.Informativo_CancellazioneFlussoDaVPN_DaFarsi.ToString("D"), TPPosConfigurazioni.LogFlussi.Tipo.Informativo_CancellazioneFlussoDaVPN_InCorso.ToString("D")}
+            arrCodiciTipo = {TPPosConfigurazioni.LogFlussi.Tipo.Informativo_CancellazioneFlussoDaVPN_DaFarsi.ToString("D"), TPPosConfigurazioni.LogFlussi.Tipo.Informativo_CancellazioneFlussoDaVPN_InCorso.ToString("D")}
             ' The same rule as the start date applies here: only the VPN-cancellation types are
             ' limited by the end date, whose whole day is included (before midnight of the next day).
-            strFiltro += String.Concat("(NOT ", "CodTipo", " IN (", String.Join(",", arrCodiciEsclusi), ") OR ",
-                                       "(", "CodTipo", " IN (", String.Join(",", arrCodiciEsclusi), ") AND ",
+            strFiltro += String.Concat("(NOT ", "CodTipo", " IN (", String.Join(",", arrCodiciTipo), ") OR ",
+                                       "(", "CodTipo", " IN (", String.Join(",", arrCodiciTipo), ") AND ",
                                        "Data", " < '", dtFilterDataFine.SelectedDate.Value.AddDays(1).ToString("yyyyMMdd"), "'))")
         End If
 
@@ -267,17 +267,17 @@ Partial Public Class LogFlussi
         ' least as many items. DisplayFormat may be Nothing or empty, in which case no format is
         ' applied.
         For i As Integer = 0 To DisplayColNames.GetUpperBound(0)
-            Dim imgColumn As New GridBoundColumn
-            imgColumn.UniqueName = DisplayColNames(i)
-            imgColumn.DataField = DisplayColNames(i)
-            imgColumn.Visible = True
-            If DisplayFormat IsNot Nothing AndAlso DisplayFormat.Length > 0 Then imgColumn.DataFormatString = DisplayFormat(i)
-            imgColumn.HeaderText = DisplayColCaptions(i)
+            Dim boundColumn As New GridBoundColumn
+            boundColumn.UniqueName = DisplayColNames(i)
+            boundColumn.DataField = DisplayColNames(i)
+            boundColumn.Visible = True
+            If DisplayFormat IsNot Nothing AndAlso DisplayFormat.Length > 0 Then boundColumn.DataFormatString = DisplayFormat(i)
+            boundColumn.HeaderText = DisplayColCaptions(i)
             If DisplayColWidth(i) = 0 Then
-                imgColumn.Display = False
+                boundColumn.Display = False
             End If
-            imgColumn.HeaderStyle.Width = DisplayColWidth(i)
-            Grid.MasterTableView.Columns.Add(imgColumn)
+            boundColumn.HeaderStyle.Width = DisplayColWidth(i)
+            Grid.MasterTableView.Columns.Add(boundColumn)
         Next i
 
         ' The filler column has no width and always holds an empty string. It takes the space left
