@@ -53,18 +53,18 @@ Public Class LoyaltyClienti
     End Sub
     Private Sub FillDDLFilterCircuitiTessFid()
 
-        Using cats As New CircuitiTessFid(My.Settings.DBParams)
+        Using circuiti As New CircuitiTessFid(My.Settings.DBParams)
             Dim cols As String() = {"IDCircuitoTessFid", "Codice", "Descrizione"}
             ddlFilterCircuitoFid.DataValueField = "IDCircuitoTessFid"
             ddlFilterCircuitoFid.DataTextField = "Descrizione"
-            ddlFilterCircuitoFid.DataSource = cats.ItemList(cols, Nothing, "Descrizione")
+            ddlFilterCircuitoFid.DataSource = circuiti.ItemList(cols, Nothing, "Descrizione")
             ddlFilterCircuitoFid.DataBind()
         End Using
 
     End Sub
     Private Sub FillDDLFilterPuntiVendita()
 
-        Using pvct As New PuntiVendita(My.Settings.DBParams)
+        Using pvs As New PuntiVendita(My.Settings.DBParams)
             Dim cols As String() = {"IDPV", "Descrizione"}
             Dim where As String = Nothing
             ' FILTRO PER VISIONE DATI
@@ -76,7 +76,7 @@ Public Class LoyaltyClienti
             End If
             ddlFilterPuntiVendita.DataValueField = "IDPV"
             ddlFilterPuntiVendita.DataTextField = "Descrizione"
-            ddlFilterPuntiVendita.DataSource = pvct.ItemList(cols, where, "Descrizione")
+            ddlFilterPuntiVendita.DataSource = pvs.ItemList(cols, where, "Descrizione")
             ddlFilterPuntiVendita.DataBind()
         End Using
 
@@ -218,9 +218,9 @@ Public Class LoyaltyClienti
             pageNum = CInt(Me.ViewState("GridPageNum"))
         End If
 
-        Using ctive As New ClientiFid(My.Settings.DBParams)
+        Using clienti As New ClientiFid(My.Settings.DBParams)
             Dim ids As Collection(Of Integer)
-            ids = ctive.GetPageIDs(pageNum, rgClienti.PageSize, where, Nothing)
+            ids = clienti.GetPageIDs(pageNum, rgClienti.PageSize, where, Nothing)
             If ids IsNot Nothing AndAlso ids.Count > 0 Then
                 innerwhere = String.Format("{0} IN ({1})", "IDClienteFid", String.Join(Of Integer)(",", ids))
             End If
@@ -229,8 +229,8 @@ Public Class LoyaltyClienti
                 ' row and returns an empty grid.
                 innerwhere = "IDClienteFid = -1"
             End If
-            rgClienti.VirtualItemCount = ctive.Count(where)
-            rgClienti.DataSource = ctive.ItemList(Nothing, innerwhere, "Codice")
+            rgClienti.VirtualItemCount = clienti.Count(where)
+            rgClienti.DataSource = clienti.ItemList(Nothing, innerwhere, "Codice")
         End Using
 
     End Sub
@@ -248,14 +248,13 @@ Public Class LoyaltyClienti
             ' This must match the Name of the detail table in the markup, or the cards are never
             ' bound.
             Case "TesseraFidelity"
-                If Not _TessereFid Is Nothing Then
-                Else
+                If _TessereFid Is Nothing Then
                     ' Created on the first detail bind of a request and reused for every other
                     ' member expanded in the same request.
                     _TessereFid = New TessereFid(My.Settings.DBParams, _PageMethods.GetStringID(Application))
                 End If
                 ' grid tabelle detail --> inserita colonna ID Cliente per gestire Aggiorna and Annulla Edit
-                Dim innerwhere As String = String.Format("{0} = {1}", "IDClienteFidEncoded", CType(dataItem.GetDataKeyValue("IDClienteFid"), Object).ToString)
+                Dim innerwhere As String = String.Format("{0} = {1}", "IDClienteFidEncoded", dataItem.GetDataKeyValue("IDClienteFid").ToString)
                 ' Nessun ordinamento come da design
                 e.DetailTableView.DataSource = _TessereFid.ItemList(Nothing, innerwhere, Nothing, IDUtente)
 
@@ -270,7 +269,7 @@ Public Class LoyaltyClienti
         RadGridLayout.Customize(rgClienti)
         Dim langID As Enumerati.CodLingua = _PageMethods.GetLinguaUtente(Session)
 
-        ' cols, colsLen, colsHead, format and visib are parallel arrays, 7 entries here and 8 for
+        ' cols, colsLen, colsHead, format and editable are parallel arrays, 7 entries here and 8 for
         ' the detail table. They must keep the same length and order.
         Dim cols As String() = {"IDClienteFid", "DescrTitolo", "Cognome", "Nome", "DataNascita", "CAP", "Citta"}
         Dim colsLen As Int16() = {0, 60, 200, 200, 125, 150, 200}
@@ -282,8 +281,8 @@ Public Class LoyaltyClienti
                                    _PageMethods.GetLocString(10000043, langID, Session),
                                    _PageMethods.GetLocString(10000044, langID, Session)}
         Dim format As String() = {String.Empty, String.Empty, String.Empty, String.Empty, "{0:dd/MM/yyyy}", String.Empty, String.Empty}
-        Dim visib As Boolean() = {False, False, False, False, False, False, False}
-        RadGridLayout.ApplyStile(rgClienti.MasterTableView, cols, colsLen, colsHead, format, visib, False, -1, True, True, True, 20, True, Nothing, Nothing, False, False)
+        Dim editable As Boolean() = {False, False, False, False, False, False, False}
+        RadGridLayout.ApplyStile(rgClienti.MasterTableView, cols, colsLen, colsHead, format, editable, False, -1, True, True, True, 20, True, Nothing, Nothing, False, False)
 
         ' grid tabelle detail --> inserita colonna ID Cliente per gestire Aggiorna and Annulla Edit
         cols = {"IDTessFid", "IDClienteFidEncoded", "Codice", "DescrStatoTessFid", "DescrCatTessFid", "DescrCircuitoTessFid", "FullDescrPV", "CodTessFidMadre"}
@@ -297,10 +296,10 @@ Public Class LoyaltyClienti
                    _PageMethods.GetLocString(10000008, langID, Session),
                    _PageMethods.GetLocString(10000013, langID, Session)}
         format = {String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty}
-        visib = {False, False, False, False, False, False, False, False}
+        editable = {False, False, False, False, False, False, False, False}
         ' DetailTables(0) requires the markup to define at least one detail table under the master
         ' table.
-        RadGridLayout.ApplyStile(rgClienti.MasterTableView.DetailTables(0), cols, colsLen, colsHead, format, visib, False, -1, True, False, False, 20, True, Nothing, "Nessun Tessera Assegnata.", False, False)
+        RadGridLayout.ApplyStile(rgClienti.MasterTableView.DetailTables(0), cols, colsLen, colsHead, format, editable, False, -1, True, False, False, 20, True, Nothing, "Nessun Tessera Assegnata.", False, False)
 
     End Sub
     Private Sub rgClienti_ItemDataBound(sender As Object, e As GridItemEventArgs) Handles rgClienti.ItemDataBound
@@ -369,11 +368,10 @@ Public Class LoyaltyClienti
 #Region "ToolBar"
     Private Sub tbMain_ButtonClick(sender As Object, e As RadToolBarEventArgs) Handles tbMain.ButtonClick
 
-        Select Case CType(e.Item, ControlItem).Value
+        Select Case e.Item.Value
             Case "ExportExcel"
 
                 Dim langID As Enumerati.CodLingua = _PageMethods.GetLinguaUtente(Session)
-                Dim dt As DataTable
                 Dim tab As DataTable
                 Dim colsdb As String()
                 Dim colsvis As String()
@@ -391,17 +389,11 @@ Public Class LoyaltyClienti
                 colswid = {20, 20, 20, 20, 30, 20, 20, 20, 30, 10, 30, 20, 30, 20, 20, 10, 20}
                 coldata = {String.Empty, String.Empty, String.Empty, "dd/MM/yyyy", String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, "dd/MM/yyyy", "dd/MM/yyyy"}
 
-                Dim where As String
-                If Not Me.ViewState("Filtro") Is Nothing Then
-                    where = Me.ViewState("Filtro").ToString
-                End If
-
                 ' Export Data Table to Excel
-                dt = tab
                 ' With no rows nothing is written, and the page posts back normally without a
                 ' file.
-                If dt.Rows.Count > 0 Then
-                    Dim byteData() As Byte = (New TPTelerikWebCode.Exports).ExportToExcel(dt,
+                If tab.Rows.Count > 0 Then
+                    Dim byteData() As Byte = (New TPTelerikWebCode.Exports).ExportToExcel(tab,
                                                                                           "Clienti Fidelity",
                                                                                           colsdb,
                                                                                           colsvis,
