@@ -303,7 +303,7 @@ Public Class LoyaltyTessere
                 If _AccumulatoreSaldi Is Nothing Then _AccumulatoreSaldi = New TPFidelity.AccumulatoreFidelity_Saldi(My.Settings.DBParams)
                 ' GetDataKeyValue only works if IDTessFid is among the master table's data
                 ' keys. Without it, the value comes back as Nothing and ToString fails.
-                oFilter = String.Concat(_AccumulatoreSaldi.Fields.IDTessFid, " = ", CType(dataItem.GetDataKeyValue(_AccumulatoreSaldi.Fields.IDTessFid), Object).ToString())
+                oFilter = String.Concat(_AccumulatoreSaldi.Fields.IDTessFid, " = ", dataItem.GetDataKeyValue(_AccumulatoreSaldi.Fields.IDTessFid).ToString())
 
                 e.DetailTableView.DataSource = _AccumulatoreSaldi.ItemList(Nothing, oFilter, Nothing)
         End Select
@@ -324,9 +324,9 @@ Public Class LoyaltyTessere
         ' ParseExact.
         Dim aLabelFormats As String() = {String.Empty, String.Empty, String.Empty, String.Empty, "{0:dd/MM/yyyy}", String.Empty, "{0:dd/MM/yyyy HH:mm}", String.Empty, String.Empty, String.Empty, String.Empty}
         Dim aAllowEdit As Boolean() = {False, False, False, False, False, False, False, False, False, False, False}
-        Dim aDefaultSorting As String = Nothing
+        Dim aNoRecordsText As String = Nothing
         TPTelerikWebCode.RadGridLayout.ApplyStile(rgTessere.MasterTableView, aFields, aWidths, aLabels, aLabelFormats, aAllowEdit, _
-                                                  False, -1, True, True, True, 20, True, aDefaultSorting, _
+                                                  False, -1, True, True, True, 20, True, aNoRecordsText, _
                                                   Nothing, False, False)
 
         'sottogriglia
@@ -335,9 +335,9 @@ Public Class LoyaltyTessere
         aLabels = {String.Empty, String.Empty, _PageMethods.GetLocString(10000020, aLingua, Session), _PageMethods.GetLocString(10000021, aLingua, Session), _PageMethods.GetLocString(10000022, aLingua, Session), _PageMethods.GetLocString(10000023, aLingua, Session), _PageMethods.GetLocString(10000009, aLingua, Session), _PageMethods.GetLocString(10000024, aLingua, Session), _PageMethods.GetLocString(10000025, aLingua, Session), _PageMethods.GetLocString(10000026, aLingua, Session), _PageMethods.GetLocString(10000027, aLingua, Session), _PageMethods.GetLocString(10000028, aLingua, Session), _PageMethods.GetLocString(10000029, aLingua, Session)}
         aLabelFormats = {String.Empty, String.Empty, String.Empty, String.Empty, "CheckBox", "{0:dd/MM/yyyy HH:mm}", "{0:dd/MM/yyyy HH:mm}", "Numeric", "Numeric", "Numeric", "Numeric", "Numeric", "Numeric", "Numeric"}
         aAllowEdit = {False, False, False, False, False, False, False, False, False, False, False, False, False}
-        aDefaultSorting = Nothing
+        aNoRecordsText = Nothing
         TPTelerikWebCode.RadGridLayout.ApplyStile(rgTessere.MasterTableView.DetailTables(0), aFields, aWidths, aLabels, aLabelFormats, aAllowEdit, _
-                                                  False, -1, True, False, False, 20, True, aDefaultSorting, _
+                                                  False, -1, True, False, False, 20, True, aNoRecordsText, _
                                                   "Nessun Saldo Tessera.", False, False)
     End Sub
 
@@ -531,9 +531,9 @@ Public Class LoyaltyTessere
                 ' Uses the same saved filter as the grid but without page IDs, so every
                 ' matching card is exported, not only the visible page. With zero rows nothing
                 ' is written and the page renders as usual.
-                Using oTesssereDT As DataTable = oTessereFid.ItemList(Nothing, oFilter, "Codice", IDUtente)
-                    If oTesssereDT.Rows.Count > 0 Then
-                        Dim exportBtyes As Byte() = New TPTelerikWebCode.Exports().ExportToExcel(oTesssereDT, "Tessere", aFields, aLabels, aWidths, aFormats).ToArray()
+                Using oTessereDT As DataTable = oTessereFid.ItemList(Nothing, oFilter, "Codice", IDUtente)
+                    If oTessereDT.Rows.Count > 0 Then
+                        Dim exportBytes As Byte() = New TPTelerikWebCode.Exports().ExportToExcel(oTessereDT, "Tessere", aFields, aLabels, aWidths, aFormats).ToArray()
                         ' Headers and content are cleared so the response holds only the xlsx
                         ' bytes. Response.End stops the request, so no page markup is added to
                         ' the file.
@@ -541,7 +541,7 @@ Public Class LoyaltyTessere
                         Response.ClearContent()
                         Response.AppendHeader("content-disposition", "attachment; filename=ExportedFile.xlsx")
                         Response.ContentType = "application/vnd.openxmlformats-officedocument.spreadsheetml.sheet"
-                        Response.BinaryWrite(exportBtyes)
+                        Response.BinaryWrite(exportBytes)
                         Response.End()
                     End If
                 End Using
