@@ -47,15 +47,15 @@ Public Class Reports
 
         Dim CodLingua As CodLingua = _PageMethods.GetLinguaUtente(Session)
 
-        ' ColList, ColWidth, DataField, FormatString and Filters line up by index. Adding a column
+        ' ColList, ColWidth, ColCaption, FormatString and ColEditable line up by index. Adding a column
         ' means extending all five arrays at the same position.
         Dim ColList As String() = {"IDPV", "Codice", "Descrizione"}
         Dim ColWidth As Short() = {0, 100, -1}
-        Dim DataField As String() = {String.Empty, _PageMethods.GetLocString(10000004, CodLingua, Session), _PageMethods.GetLocString(10000071, CodLingua, Session)}
+        Dim ColCaption As String() = {String.Empty, _PageMethods.GetLocString(10000004, CodLingua, Session), _PageMethods.GetLocString(10000071, CodLingua, Session)}
         Dim FormatString As String() = {String.Empty, String.Empty, String.Empty}
-        Dim Filters As Boolean() = {False, False, False}
+        Dim ColEditable As Boolean() = {False, False, False}
 
-        RadGridLayout.ApplyStile(rgWizardPuntiVendita.MasterTableView, ColList, ColWidth, DataField, FormatString, Filters, False, -1, False, False, False, 20, False, Nothing, Nothing, False, True)
+        RadGridLayout.ApplyStile(rgWizardPuntiVendita.MasterTableView, ColList, ColWidth, ColCaption, FormatString, ColEditable, False, -1, False, False, False, 20, False, Nothing, Nothing, False, True)
     End Sub
 
     Private Sub rgWizardPuntiVendita_NeedDataSource(sender As Object, e As GridNeedDataSourceEventArgs) Handles rgWizardPuntiVendita.NeedDataSource
@@ -93,11 +93,11 @@ Public Class Reports
 
         Dim ColList As String() = {"IDRaccoltaFid", "Codice", "Descrizione", "DataInizio", "DataFine"}
         Dim ColWidth As Short() = {0, 80, -1, 80, 80}
-        Dim DataField As String() = {String.Empty, _PageMethods.GetLocString(10000004, CodLingua, Session), _PageMethods.GetLocString(10000071, CodLingua, Session), _PageMethods.GetLocString(10000072, CodLingua, Session), _PageMethods.GetLocString(10000073, CodLingua, Session)}
+        Dim ColCaption As String() = {String.Empty, _PageMethods.GetLocString(10000004, CodLingua, Session), _PageMethods.GetLocString(10000071, CodLingua, Session), _PageMethods.GetLocString(10000072, CodLingua, Session), _PageMethods.GetLocString(10000073, CodLingua, Session)}
         Dim FormatString As String() = {String.Empty, String.Empty, String.Empty, "{0:dd/MM/yyyy}", "{0:dd/MM/yyyy}"}
-        Dim Filters As Boolean() = {False, False, False, False, False}
+        Dim ColEditable As Boolean() = {False, False, False, False, False}
 
-        RadGridLayout.ApplyStile(rgWizardRaccolteFid.MasterTableView, ColList, ColWidth, DataField, FormatString, Filters, False, -1, False, False, False, 20, False, Nothing, Nothing, False, False)
+        RadGridLayout.ApplyStile(rgWizardRaccolteFid.MasterTableView, ColList, ColWidth, ColCaption, FormatString, ColEditable, False, -1, False, False, False, 20, False, Nothing, Nothing, False, False)
     End Sub
 
     Private Sub rgWizardRaccolteFid_NeedDataSource(sender As Object, e As GridNeedDataSourceEventArgs) Handles rgWizardRaccolteFid.NeedDataSource
