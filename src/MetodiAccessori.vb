@@ -16,7 +16,7 @@ Public Class MetodiAccessori
 
             strMsg = strMsg.Replace(vbNewLine, " ").Replace(vbCr, " ").Replace(vbLf, " ").Replace("</", "<\/").Trim
 
-            Page.ClientScript.RegisterStartupScript(Page.[GetType](), strKeyScript, String.Format("<script type=text/javascript> alert('{0}'); </SCRIPT>", strMsg))
+            Page.ClientScript.RegisterStartupScript(Page.GetType(), strKeyScript, String.Format("<script type=text/javascript> alert('{0}'); </SCRIPT>", strMsg))
         End If
     End Sub
 
