@@ -166,27 +166,27 @@ Namespace TPFidelity
         End Sub
 
         ''' <summary>
-        ''' The reading of issue 2: name or surname empty -> InvalidName / InvalidSurname; birth date in the future, or
-        ''' none (1/1/1900) while b3 is on -> InvalidBirthDate; b2 on: sex, marital status and education must be
+        ''' The checks, in order: name or surname empty -> InvalidName / InvalidSurname; birth date in the future, or
+        ''' none (1/1/1900) while RequireBirthDate is on -> InvalidBirthDate; RequireProfile on: sex, marital status and education must be
         ''' specified (InvalidGender, InvalidMaritalStatus, InvalidInstructionLevel); an e-mail given that is not
         ''' name@domain.tld -> InvalidEmailAddress; a phone given that is not a phone number (optional +, then 6 to 20
-        ''' digits, spaces, . / -, starting and ending with a digit) -> InvalidPhoneNumber; b4 on: at least one phone or
-        ''' the e-mail (MissingContacts); b5 on: a member whose birth date is given must be 18 or older (Under18Client).
-        ''' b2..b5 are the FidelityCliente settings 2..5.
+        ''' digits, spaces, . / -, starting and ending with a digit) -> InvalidPhoneNumber; RequireContacts on: at least one phone or
+        ''' the e-mail (MissingContacts); RequireAdult on: a member whose birth date is given must be 18 or older (Under18Client).
+        ''' RequireProfile, RequireBirthDate, RequireContacts and RequireAdult are the FidelityCliente settings 2..5.
         ''' </summary>
-        Public Function CheckItem(ByVal Item As ClienteFid, ByVal b2 As Boolean, ByVal b3 As Boolean, ByVal b4 As Boolean, ByVal b5 As Boolean) As CheckItemResult
+        Public Function CheckItem(ByVal Item As ClienteFid, ByVal RequireProfile As Boolean, ByVal RequireBirthDate As Boolean, ByVal RequireContacts As Boolean, ByVal RequireAdult As Boolean) As CheckItemResult
             If String.IsNullOrWhiteSpace(Item.Nome) Then Return CheckItemResult.InvalidName
             If String.IsNullOrWhiteSpace(Item.Cognome) Then Return CheckItemResult.InvalidSurname
             Dim conData As Boolean = Item.DataNascita > NoDate
-            If Item.DataNascita > Date.Today OrElse (b3 AndAlso Not conData) Then Return CheckItemResult.InvalidBirthDate
-            If b2 AndAlso Item.CodSesso = Sesso.NotSpecified Then Return CheckItemResult.InvalidGender
-            If b2 AndAlso Item.CodStatoCivile = StatoCivile.NotSpecified Then Return CheckItemResult.InvalidMaritalStatus
-            If b2 AndAlso Item.CodLivelloIstruzione = LivelloIstruzione.NotSpecified Then Return CheckItemResult.InvalidInstructionLevel
+            If Item.DataNascita > Date.Today OrElse (RequireBirthDate AndAlso Not conData) Then Return CheckItemResult.InvalidBirthDate
+            If RequireProfile AndAlso Item.CodSesso = Sesso.NotSpecified Then Return CheckItemResult.InvalidGender
+            If RequireProfile AndAlso Item.CodStatoCivile = StatoCivile.NotSpecified Then Return CheckItemResult.InvalidMaritalStatus
+            If RequireProfile AndAlso Item.CodLivelloIstruzione = LivelloIstruzione.NotSpecified Then Return CheckItemResult.InvalidInstructionLevel
             If Not String.IsNullOrWhiteSpace(Item.IndirizzoEMail) AndAlso Not Regex.IsMatch(Item.IndirizzoEMail.Trim(), "^[^@\s]+@[^@\s]+\.[^@\s.]+$") Then Return CheckItemResult.InvalidEmailAddress
             Dim tel As String() = {Item.Telefono1, Item.Telefono2, Item.TelMobile}
             If tel.Any(Function(t) Not String.IsNullOrWhiteSpace(t) AndAlso Not Regex.IsMatch(t.Trim(), "^\+?[0-9][0-9 ./-]{4,18}[0-9]$")) Then Return CheckItemResult.InvalidPhoneNumber
-            If b4 AndAlso tel.Concat({Item.IndirizzoEMail}).All(Function(t) String.IsNullOrWhiteSpace(t)) Then Return CheckItemResult.MissingContacts
-            If b5 AndAlso conData AndAlso Item.DataNascita.AddYears(18) > Date.Today Then Return CheckItemResult.Under18Client
+            If RequireContacts AndAlso tel.Concat({Item.IndirizzoEMail}).All(Function(t) String.IsNullOrWhiteSpace(t)) Then Return CheckItemResult.MissingContacts
+            If RequireAdult AndAlso conData AndAlso Item.DataNascita.AddYears(18) > Date.Today Then Return CheckItemResult.Under18Client
             Return CheckItemResult.No_Error
         End Function
     End Class
